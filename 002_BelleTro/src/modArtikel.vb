@@ -88,7 +88,7 @@ Module modArtikel
         Dim iZaehler As Short
         Dim instringColl As New Collection
 
-        For iZaehler = 1 To UBound(Werte)
+        For iZaehler = 0 To UBound(Werte)
             instringColl.Add(Werte(iZaehler))
         Next iZaehler
         ArrayToCollection = instringColl
@@ -177,7 +177,7 @@ Module modArtikel
         Return True
     End Function
 	
-	Public Function Modulo_11_Algorithm(ByVal NR As String, ByVal StrLen As Integer, ByVal StartGewicht As Integer, ByVal CalcPrüfziffer As String) As Boolean
+	Public Function Modulo_11_Algorithm(ByVal NR As String, ByVal StrLen As Integer, ByVal StartGewicht As Integer, ByRef CalcPrüfziffer As String) As Boolean
 
 		Dim StWork As String
 		Dim Zaehler As Integer
