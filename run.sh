@@ -1,17 +1,34 @@
 #!/usr/bin/env bash
 # Builds and runs the program with its stand-ins (see README.md).
-#   bash run.sh test             build, then run all tests
-#   bash run.sh start            build, then start Form2
+#   bash run.sh test                    build, start the stand-ins, run all tests, stop them
+#   bash run.sh start                   build, start the stand-ins and Form2
 set -euo pipefail
 cd "$(dirname "$0")"
+top=$PWD
 export LANG=de_DE.UTF-8 DOTNET_CLI_UI_LANGUAGE=en DOTNET_NOLOGO=1 MONO_IOMAP=all
+# Windows authentication goes through GSSAPI (gss-ntlmssp) with the stand-in user of this file.
+export NTLM_USER_FILE=$top/stubs/sqlserver/ntlm_users
 
 dotnet build BelleTro.sln -v q -nologo
 
+pids=()
+trap 'kill "${pids[@]}" 2>/dev/null || true' EXIT
+# $1: the SQL Server stand-in's data folder
+start_stubs() {
+  dotnet stubs/sqlserver/bin/Debug/net10.0/SqlServerStub.dll "$1" 002_BelleTro/src/Schema stubs/sqlserver &
+  pids+=($!)
+  for _ in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/1433) 2>/dev/null && return; sleep 0.2; done
+  echo "a stand-in did not start" >&2; exit 1
+}
+
 case "${1:-}" in
   test)
-    xvfb-run -a dotnet test BelleTro.sln --no-build ;;
+    data=$(mktemp -d)
+    start_stubs "$data"
+    xvfb-run -a dotnet test BelleTro.sln --no-build
+    rm -rf "$data" ;;
   start)
+    start_stubs "$top/data"
     cd 001_BelleTro/src/bin/Debug/net48
     if [ -n "${DISPLAY:-}" ]; then mono BelleTroCDBib.exe
     else xvfb-run -a -s "-screen 0 1024x768x24" mono BelleTroCDBib.exe; fi ;;
