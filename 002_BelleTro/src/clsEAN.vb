@@ -209,7 +209,8 @@ exitEAN_Ok:
         'Eingabe: NR   die Barcode Nummer
         'Rückgabe:Die Barcode Nummer als String   
 
-        Dim VerlagsNummerLänge As Integer
+        ' The longest publisher prefix that VerlagsNummerEintragen stores has 8 digits.
+        Dim VerlagsNummerLänge As Integer = 8
         Dim certain0, [resume] As Boolean
         Dim cmd As New SqlCommand
         Dim strCmdText As String

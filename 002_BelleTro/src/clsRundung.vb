@@ -68,6 +68,15 @@ Public Class clsRundung
 
         objCon = MyConn
         objColRundung = New Collection
+        objCmd.CommandText = "SELECT V, B, A FROM Rundung WHERE AuftragNr=@AuftragNr ORDER BY V"
+        objCmd.Parameters.AddWithValue("@AuftragNr", AuftragNr)
+        objCmd.Connection = objCon
+        objSQL.SelectCommand = objCmd
+        objSQL.Fill(dsWährung)
+        Dim currentRow As DataRow
+        For Each currentRow In dsWährung.Tables(0).Rows
+            objColRundung.Add(currentRow)
+        Next
     End Sub
 
 End Class

@@ -258,7 +258,7 @@ Namespace de.pcbis.ws
         End Property
         
         '''<remarks/>
-        <System.Xml.Serialization.XmlElementAttribute(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified, IsNullable:=true)>  _
+        <System.Xml.Serialization.XmlElementAttribute(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)>  _
         Public Property Art() As ArtType
             Get
                 Return Me.artField
@@ -280,7 +280,7 @@ Namespace de.pcbis.ws
         End Property
         
         '''<remarks/>
-        <System.Xml.Serialization.XmlElementAttribute(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified, IsNullable:=true)>  _
+        <System.Xml.Serialization.XmlElementAttribute(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified)>  _
         Public Property Menge() As UInteger
             Get
                 Return Me.mengeField
