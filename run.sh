@@ -2,6 +2,7 @@
 # Builds and runs the program with its stand-ins (see README.md).
 #   bash run.sh test                    build, start the stand-ins, run all tests, stop them
 #   bash run.sh start                   build, start the stand-ins and Form2
+#   bash run.sh example METHOD [ARGS]   build, start the stand-ins and call clsCDBib like its caller
 set -euo pipefail
 cd "$(dirname "$0")"
 top=$PWD
@@ -17,21 +18,30 @@ trap 'kill "${pids[@]}" 2>/dev/null || true' EXIT
 start_stubs() {
   dotnet stubs/sqlserver/bin/Debug/net10.0/SqlServerStub.dll "$1" 002_BelleTro/src/Schema stubs/sqlserver &
   pids+=($!)
-  for _ in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/1433) 2>/dev/null && return; sleep 0.2; done
-  echo "a stand-in did not start" >&2; exit 1
+  dotnet stubs/knv/bin/Debug/net10.0/KnvStub.dll 8089 "$1" &
+  pids+=($!)
+  for port in 1433 8089; do
+    for _ in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/$port) 2>/dev/null && break; sleep 0.2; done
+    (exec 3<>/dev/tcp/127.0.0.1/$port) 2>/dev/null || { echo "a stand-in did not start" >&2; exit 1; }
+  done
 }
+# Only the program's own process reaches the web service, through the stand-in as its proxy.
+web() { http_proxy=http://127.0.0.1:8089 "$@"; }
 
 case "${1:-}" in
   test)
     data=$(mktemp -d)
     start_stubs "$data"
-    xvfb-run -a dotnet test BelleTro.sln --no-build
+    web xvfb-run -a dotnet test BelleTro.sln --no-build
     rm -rf "$data" ;;
   start)
     start_stubs "$top/data"
-    cd 001_BelleTro/src/bin/Debug/net48
-    if [ -n "${DISPLAY:-}" ]; then mono BelleTroCDBib.exe
-    else xvfb-run -a -s "-screen 0 1024x768x24" mono BelleTroCDBib.exe; fi ;;
+    if [ -n "${DISPLAY:-}" ]; then web mono 001_BelleTro/src/bin/Debug/net48/BelleTroCDBib.exe
+    else web xvfb-run -a -s "-screen 0 1024x768x24" mono 001_BelleTro/src/bin/Debug/net48/BelleTroCDBib.exe; fi ;;
+  example)
+    shift
+    start_stubs "$top/data"
+    web xvfb-run -a mono 001_BelleTro/example/bin/Debug/net48/Aufrufer.exe "$@" ;;
   *)
-    echo "usage: bash run.sh test|start" >&2; exit 2 ;;
+    echo "usage: bash run.sh test|start|example METHOD [ARGS]" >&2; exit 2 ;;
 esac

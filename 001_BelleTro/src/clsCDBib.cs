@@ -166,8 +166,7 @@ namespace BelleTro
     int k = objDataSet.Tables[0].Rows.Count;
     for(i = 0; i < k; i++){
      objRow = objDataSet.Tables[0].Rows[i];
-     // The KNV sources are given their web login fields in this method. KNV_Search_ISBN instead
-     // sets CD fields from the same table columns.
+     // The KNV sources are given their web login fields, as in KNV_Search_ISBN.
      objKNV.Verkehrsnummer = Conversions.ToString(objRow["VKN"]);
      objKNV.LieferantNr = Conversions.ToInteger(objRow["Lieferantnr"]);
      objKNV.WebPwd = Conversions.ToString(objRow["Pwd"]);
@@ -302,11 +301,11 @@ namespace BelleTro
     int k = objDataSet.Tables[0].Rows.Count;
     for(i=0; i< k;i++){
      objRow = objDataSet.Tables[0].Rows[i];
+     objKNV.Verkehrsnummer = Conversions.ToString(objRow["VKN"]);
      objKNV.LieferantNr = Conversions.ToInteger(objRow["Lieferantnr"]);
-     objKNV.CDDB = objRow["CDDB"].ToString();
-     objKNV.CDLogin = objRow["login"].ToString();
-     objKNV.CDPwd = objRow["Pwd"].ToString();
-     objKNV.CDPfad = objRow["PfadZuCD"].ToString();
+     objKNV.WebPwd = Conversions.ToString(objRow["Pwd"]);
+     objKNV.WebLogin = Conversions.ToString(objRow["Login"]);
+     objKNV.WebDB = Conversions.ToString(objRow["CDDB"]);
      objKNV.OpenDatabase();
      objKNV.SearchISBN(ISBN);
      objKNV.CloseDatabase();

@@ -707,8 +707,17 @@ Public MustInherit Class clsBaseQuaveTixArtikelImport
     ''' current ProgID and LieferantNr.
     ''' </summary>
     Public Sub AddNewArtikel(ByVal Artikel As clsBaseQuaveTixArtikel)
+        Dim cmdErgebnis As New SqlCommand
+
         objSearchResults.Add(Artikel)
         ArtikelEintragen(strProgID, True, LieferantNr, Artikel, 0)
+        ' The calling program reads the hits of its ProgID from TMP_Artikel_SucheErgebnis; the
+        ' search links the row to the article by the EAN as Artikel.ISBN holds it.
+        cmdErgebnis.Connection = objActiveConnection
+        cmdErgebnis.CommandText = "INSERT INTO TMP_Artikel_SucheErgebnis(ProgID,EAN,Artikelident) VALUES(@ProgID,@EAN,0)"
+        cmdErgebnis.Parameters.AddWithValue("@ProgID", If(strProgID, ""))
+        cmdErgebnis.Parameters.AddWithValue("@EAN", Replace(Artikel.EAN.Value, "-", ""))
+        cmdErgebnis.ExecuteNonQuery()
     End Sub
 
     Public MustOverride Function OpenDatabase() As Boolean

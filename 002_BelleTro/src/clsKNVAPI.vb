@@ -310,7 +310,6 @@ Public Overrides Function StartISBNSearch(ISBN As String) As Boolean
             Me.GefundeneTitel = Nothing
             StartISBNSearch = False
         End Try
-        StartISBNSearch = True
 
 
     End Function

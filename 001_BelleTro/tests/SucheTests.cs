@@ -1,0 +1,69 @@
+using System;
+using System.Windows.Forms;
+using BelleTro;
+using Xunit;
+
+namespace BelleTro.Tests
+{
+    [Collection("Datenbank")]
+    public class SucheTests
+    {
+        static clsCDBib Verbunden(string Datenbank)
+        {
+            modProgGlobals.ReleaseGlobals();
+            clsCDBib objCDBib = new clsCDBib();
+            objCDBib.ProgID = "P1";
+            objCDBib.SetConnectString(TestDatenbank.ConnectString(Datenbank));
+            return objCDBib;
+        }
+
+        static int Anzahl(string Datenbank, string Sql)
+        {
+            return Convert.ToInt32(TestDatenbank.Wert(Datenbank, Sql));
+        }
+
+        // Two wholesaler sources, given out of SortID order.
+        static void ZweiKNVQuellen(string Datenbank)
+        {
+            TestDatenbank.Wert(Datenbank, "INSERT INTO Artikel_KNV_Biblio(ProgID,SortID,LieferantNr,VKN,Login,Pwd,CDDB) VALUES('P1',2,700,'12345','u','p','KNV'),('P1',1,600,'12345','u','p','KNV'),('P2',1,800,'1','u','p','KNV')");
+        }
+
+        [Fact]
+        public void KNV_Search_ISBN_ImportiertUeberBeideQuellen()
+        {
+            string db = TestDatenbank.NeuerName();
+            ZweiKNVQuellen(db);
+            Verbunden(db).KNV_Search_ISBN("3-596-29431-2");
+            Assert.Equal("9783596294312", TestDatenbank.Wert(db, "SELECT EAN FROM TMP_Artikel_SucheErgebnis WHERE ProgID='P1' AND Artikelident=1"));
+            Assert.Equal("A0000001", TestDatenbank.Wert(db, "SELECT Artikelnummer FROM Artikel WHERE Artikelident=1"));
+            Assert.Equal(600, Anzahl(db, "SELECT LieferantNr FROM [Artikel Einkauf] WHERE LieferantNr IN (600,700) ORDER BY rowid"));
+            Assert.Equal(1, Anzahl(db, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr=700"));
+            Assert.Equal(0, Anzahl(db, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr=800"));
+            Assert.Equal(1, Anzahl(db, "SELECT COUNT(*) FROM Artikel"));
+        }
+
+        [Fact]
+        public void SEARCH_ISBN_FindetBeimGrossisten()
+        {
+            string db = TestDatenbank.NeuerName();
+            ZweiKNVQuellen(db);
+            clsCDBib objCDBib = Verbunden(db);
+            Assert.Null(objCDBib.SEARCH_ISBN("9783150000014"));
+            // One hit row from each source, both linked to the imported article.
+            Assert.Equal(2, Anzahl(db, "SELECT COUNT(*) FROM TMP_Artikel_SucheErgebnis WHERE ProgID='P1' AND Artikelident=1"));
+            Assert.Equal(2, Anzahl(db, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr IN (600,700)"));
+            objCDBib.SEARCH_ISBN("9780000000002");
+            Assert.Equal(2, Anzahl(db, "SELECT COUNT(*) FROM TMP_Artikel_SucheErgebnis"));
+        }
+
+        [Fact]
+        public void Aktiv_Und_Quit()
+        {
+            clsCDBib objCDBib = new clsCDBib();
+            Assert.True(objCDBib.Aktiv());
+            Assert.NotEmpty(Application.OpenForms);
+            objCDBib.Quit();
+            Assert.Empty(Application.OpenForms);
+        }
+    }
+}
