@@ -11,6 +11,9 @@ export LANG=de_DE.UTF-8 DOTNET_CLI_UI_LANGUAGE=en DOTNET_NOLOGO=1 MONO_IOMAP=all
 export NTLM_USER_FILE=$top/stubs/sqlserver/ntlm_users
 
 dotnet build BelleTro.sln -v q -nologo
+# The CD library stand-in goes beside every build of the library that imports it.
+gcc -shared -fPIC -O2 -o stubs/vlbapi/libvlbapi.so stubs/vlbapi/vlbapi.c
+for dir in $(dirname $(find . -path '*/bin/*' -name BelleTro.dll)); do cp stubs/vlbapi/libvlbapi.so "$dir/"; done
 
 pids=()
 trap 'kill "${pids[@]}" 2>/dev/null || true' EXIT
@@ -32,7 +35,7 @@ case "${1:-}" in
   test)
     data=$(mktemp -d)
     start_stubs "$data"
-    web xvfb-run -a dotnet test BelleTro.sln --no-build
+    web xvfb-run -a dotnet test BelleTro.sln --no-build -m:1
     rm -rf "$data" ;;
   start)
     start_stubs "$top/data"

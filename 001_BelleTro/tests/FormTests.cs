@@ -9,15 +9,18 @@ namespace BelleTro.Tests
         [Fact]
         public void frmMain_ZaehltAufrufeJeQuelle()
         {
-            using (frmMain objForm = new frmMain())
+            UiThread.Run(() =>
             {
-                objForm.Minimize();
-                objForm.AddAufrufKNV(1);
-                objForm.AddAufrufKNV(2);
-                objForm.AddAufrufVLB(1);
-                Assert.Equal("Aufrufe KNV: 3", objForm.Controls["lblAufrufeKNV"].Text);
-                Assert.Equal("Aufrufe VLB: 1", objForm.Controls["lblAufrufeVLB"].Text);
-            }
+                using (frmMain objForm = new frmMain())
+                {
+                    objForm.Minimize();
+                    objForm.AddAufrufKNV(1);
+                    objForm.AddAufrufKNV(2);
+                    objForm.AddAufrufVLB(1);
+                    Assert.Equal("Aufrufe KNV: 3", objForm.Controls["lblAufrufeKNV"].Text);
+                    Assert.Equal("Aufrufe VLB: 1", objForm.Controls["lblAufrufeVLB"].Text);
+                }
+            });
         }
     }
 }

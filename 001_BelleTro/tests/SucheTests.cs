@@ -31,39 +31,60 @@ namespace BelleTro.Tests
         [Fact]
         public void KNV_Search_ISBN_ImportiertUeberBeideQuellen()
         {
-            string db = TestDatenbank.NeuerName();
-            ZweiKNVQuellen(db);
-            Verbunden(db).KNV_Search_ISBN("3-596-29431-2");
-            Assert.Equal("9783596294312", TestDatenbank.Wert(db, "SELECT EAN FROM TMP_Artikel_SucheErgebnis WHERE ProgID='P1' AND Artikelident=1"));
-            Assert.Equal("A0000001", TestDatenbank.Wert(db, "SELECT Artikelnummer FROM Artikel WHERE Artikelident=1"));
-            Assert.Equal(600, Anzahl(db, "SELECT LieferantNr FROM [Artikel Einkauf] WHERE LieferantNr IN (600,700) ORDER BY rowid"));
-            Assert.Equal(1, Anzahl(db, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr=700"));
-            Assert.Equal(0, Anzahl(db, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr=800"));
-            Assert.Equal(1, Anzahl(db, "SELECT COUNT(*) FROM Artikel"));
+            UiThread.Run(() =>
+            {
+                string db = TestDatenbank.NeuerName();
+                ZweiKNVQuellen(db);
+                Verbunden(db).KNV_Search_ISBN("3-596-29431-2");
+                Assert.Equal("9783596294312", TestDatenbank.Wert(db, "SELECT EAN FROM TMP_Artikel_SucheErgebnis WHERE ProgID='P1' AND Artikelident=1"));
+                Assert.Equal("A0000001", TestDatenbank.Wert(db, "SELECT Artikelnummer FROM Artikel WHERE Artikelident=1"));
+                Assert.Equal(600, Anzahl(db, "SELECT LieferantNr FROM [Artikel Einkauf] WHERE LieferantNr IN (600,700) ORDER BY rowid"));
+                Assert.Equal(1, Anzahl(db, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr=700"));
+                Assert.Equal(0, Anzahl(db, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr=800"));
+                Assert.Equal(1, Anzahl(db, "SELECT COUNT(*) FROM Artikel"));
+            });
         }
 
         [Fact]
         public void SEARCH_ISBN_FindetBeimGrossisten()
         {
-            string db = TestDatenbank.NeuerName();
-            ZweiKNVQuellen(db);
-            clsCDBib objCDBib = Verbunden(db);
-            Assert.Null(objCDBib.SEARCH_ISBN("9783150000014"));
-            // One hit row from each source, both linked to the imported article.
-            Assert.Equal(2, Anzahl(db, "SELECT COUNT(*) FROM TMP_Artikel_SucheErgebnis WHERE ProgID='P1' AND Artikelident=1"));
-            Assert.Equal(2, Anzahl(db, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr IN (600,700)"));
-            objCDBib.SEARCH_ISBN("9780000000002");
-            Assert.Equal(2, Anzahl(db, "SELECT COUNT(*) FROM TMP_Artikel_SucheErgebnis"));
+            UiThread.Run(() =>
+            {
+                string db = TestDatenbank.NeuerName();
+                ZweiKNVQuellen(db);
+                clsCDBib objCDBib = Verbunden(db);
+                Assert.Null(objCDBib.SEARCH_ISBN("9783150000014"));
+                // One hit row from each source, both linked to the imported article.
+                Assert.Equal(2, Anzahl(db, "SELECT COUNT(*) FROM TMP_Artikel_SucheErgebnis WHERE ProgID='P1' AND Artikelident=1"));
+                Assert.Equal(2, Anzahl(db, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr IN (600,700)"));
+                objCDBib.SEARCH_ISBN("9780000000002");
+                Assert.Equal(2, Anzahl(db, "SELECT COUNT(*) FROM TMP_Artikel_SucheErgebnis"));
+            });
         }
 
         [Fact]
         public void Aktiv_Und_Quit()
         {
-            clsCDBib objCDBib = new clsCDBib();
-            Assert.True(objCDBib.Aktiv());
-            Assert.NotEmpty(Application.OpenForms);
-            objCDBib.Quit();
-            Assert.Empty(Application.OpenForms);
+            UiThread.Run(() =>
+            {
+                clsCDBib objCDBib = new clsCDBib();
+                Assert.True(objCDBib.Aktiv());
+                Assert.NotEmpty(Application.OpenForms);
+                objCDBib.Quit();
+                Assert.Empty(Application.OpenForms);
+                // Quit also ends the running message loop: the next modal loop takes that end and
+                // returns at once (the timer only guards against a wait).
+                using (Form objDialog = new Form())
+                using (Timer objWache = new Timer())
+                {
+                    objWache.Interval = 3000;
+                    objWache.Tick += (s, e) => objDialog.Close();
+                    objWache.Start();
+                    DateTime datStart = DateTime.Now;
+                    objDialog.ShowDialog();
+                    Assert.True((DateTime.Now - datStart).TotalSeconds < 2);
+                }
+            });
         }
     }
 }

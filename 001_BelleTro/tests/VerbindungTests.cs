@@ -23,22 +23,31 @@ namespace BelleTro.Tests
         [Fact]
         public void SetConnection_MitSqlAnmeldung()
         {
-            string db = TestDatenbank.NeuerName();
-            SucheLeertErgebnis(db, o => o.SetConnection("127.0.0.1", db, "sa", "geheim", false));
+            UiThread.Run(() =>
+            {
+                string db = TestDatenbank.NeuerName();
+                SucheLeertErgebnis(db, o => o.SetConnection("127.0.0.1", db, "sa", "geheim", false));
+            });
         }
 
         [Fact]
         public void SetConnection_MitWindowsAnmeldungWieForm2()
         {
-            string db = TestDatenbank.NeuerName();
-            SucheLeertErgebnis(db, o => o.SetConnection(@"(local)\quavetix", db, "sa", "<password>", true));
+            UiThread.Run(() =>
+            {
+                string db = TestDatenbank.NeuerName();
+                SucheLeertErgebnis(db, o => o.SetConnection(@"(local)\quavetix", db, "sa", "<password>", true));
+            });
         }
 
         [Fact]
         public void SetConnectString_NimmtDieVerbindung()
         {
-            string db = TestDatenbank.NeuerName();
-            SucheLeertErgebnis(db, o => o.SetConnectString(TestDatenbank.ConnectString(db)));
+            UiThread.Run(() =>
+            {
+                string db = TestDatenbank.NeuerName();
+                SucheLeertErgebnis(db, o => o.SetConnectString(TestDatenbank.ConnectString(db)));
+            });
         }
     }
 }

@@ -1092,7 +1092,7 @@ Public Class clsVLBAPI
         If intDocumentsFound > 0 And intCurDocument < intDocumentsFound Then
             MyBase.GefundeneDatenÜbernehmen()
             lngDocNr = VLB_QueryNumFields(lngSession, lngSearch, intCurDocument, intCellsFound)
-            For i = 0 To intCellsFound
+            For i = 0 To intCellsFound - 1
                 intRes = VLB_QueryFieldCode(lngSession, lngSearch, intCurDocument, i, Field)
 
                 ' Field codes not listed here are skipped.

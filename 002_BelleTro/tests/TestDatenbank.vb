@@ -11,6 +11,17 @@ Public Module TestDatenbank
         Return con
     End Function
 
+    ''' <summary>
+    ''' The sample CD of the vlbapi stand-in, found from the test's folder upwards.
+    ''' </summary>
+    Public Function CDPfad() As String
+        Dim strDir As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until IO.Directory.Exists(IO.Path.Combine(strDir, "stubs"))
+            strDir = IO.Path.GetDirectoryName(strDir.TrimEnd("/"c))
+        Loop
+        Return IO.Path.Combine(strDir, "stubs", "vlbapi", "cd")
+    End Function
+
     Public Sub Ausfuehren(ByVal con As SqlConnection, ByVal Sql As String)
         Dim cmd As New SqlCommand(Sql, con)
         cmd.ExecuteNonQuery()
