@@ -9,20 +9,6 @@ namespace BelleTro.Tests
     [Collection("Datenbank")]
     public class CDTests
     {
-        static clsCDBib Verbunden(string Datenbank)
-        {
-            modProgGlobals.ReleaseGlobals();
-            clsCDBib objCDBib = new clsCDBib();
-            objCDBib.ProgID = "P1";
-            objCDBib.SetConnectString(TestDatenbank.ConnectString(Datenbank));
-            return objCDBib;
-        }
-
-        static int Anzahl(string Datenbank, string Sql)
-        {
-            return Convert.ToInt32(TestDatenbank.Wert(Datenbank, Sql));
-        }
-
         // Two CD sources, given out of SortID order, and one wholesaler source.
         static string MitQuellen()
         {
@@ -39,11 +25,11 @@ namespace BelleTro.Tests
             UiThread.Run(() =>
             {
                 string db = MitQuellen();
-                Verbunden(db).VLB_Search_ISBN("3-499-22563-8");
+                TestDatenbank.Verbunden(db).VLB_Search_ISBN("3-499-22563-8");
                 Assert.Equal("Die Farben der Magie", TestDatenbank.Wert(db, "SELECT Bezeichnung FROM Artikel"));
-                Assert.Equal(600, Anzahl(db, "SELECT LieferantNr FROM [Artikel Einkauf] WHERE LieferantNr IN (600,700) ORDER BY rowid"));
-                Assert.Equal(2, Anzahl(db, "SELECT COUNT(*) FROM TMP_Artikel_SucheErgebnis WHERE ProgID='P1' AND Artikelident=1"));
-                Assert.Equal(0, Anzahl(db, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr=500"));
+                Assert.Equal(600, TestDatenbank.Anzahl(db, "SELECT LieferantNr FROM [Artikel Einkauf] WHERE LieferantNr IN (600,700) ORDER BY rowid"));
+                Assert.Equal(2, TestDatenbank.Anzahl(db, "SELECT COUNT(*) FROM TMP_Artikel_SucheErgebnis WHERE ProgID='P1' AND Artikelident=1"));
+                Assert.Equal(0, TestDatenbank.Anzahl(db, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr=500"));
             });
         }
 
@@ -53,15 +39,15 @@ namespace BelleTro.Tests
             UiThread.Run(() =>
             {
                 string db = MitQuellen();
-                Verbunden(db).SEARCH_ISBN("3257261691");
+                TestDatenbank.Verbunden(db).SEARCH_ISBN("3257261691");
                 Assert.Equal("Das Parfum", TestDatenbank.Wert(db, "SELECT Bezeichnung FROM Artikel"));
-                Assert.Equal(2, Anzahl(db, "SELECT COUNT(*) FROM SonstPreise"));
+                Assert.Equal(2, TestDatenbank.Anzahl(db, "SELECT COUNT(*) FROM SonstPreise"));
 
                 string db2 = MitQuellen();
-                Verbunden(db2).SEARCH_ISBN("3150000017");
-                Assert.Equal(1, Anzahl(db2, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr=500"));
-                Assert.Equal(0, Anzahl(db2, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr IN (600,700)"));
-                Assert.Equal(0, Anzahl(db2, "SELECT COUNT(*) FROM SonstPreise"));
+                TestDatenbank.Verbunden(db2).SEARCH_ISBN("3150000017");
+                Assert.Equal(1, TestDatenbank.Anzahl(db2, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr=500"));
+                Assert.Equal(0, TestDatenbank.Anzahl(db2, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr IN (600,700)"));
+                Assert.Equal(0, TestDatenbank.Anzahl(db2, "SELECT COUNT(*) FROM SonstPreise"));
             });
         }
 
@@ -72,7 +58,7 @@ namespace BelleTro.Tests
             {
                 string db = MitQuellen();
                 TestDatenbank.Wert(db, "INSERT INTO Artikel(Artikelident,VK) VALUES(4,1.5)");
-                Verbunden(db).VLB_Check_ArtikelVK(4, "9783150000014");
+                TestDatenbank.Verbunden(db).VLB_Check_ArtikelVK(4, "9783150000014");
                 Assert.Equal(3.0, Convert.ToDouble(TestDatenbank.Wert(db, "SELECT VK FROM Artikel WHERE Artikelident=4")));
             });
         }
@@ -84,7 +70,7 @@ namespace BelleTro.Tests
             {
                 string db = MitQuellen();
                 TestDatenbank.Wert(db, "INSERT INTO Artikel_ISBN_Stapel(ISBN) VALUES('3150000017'),('3257261691'),('3150000017')");
-                clsCDBib objCDBib = Verbunden(db);
+                clsCDBib objCDBib = TestDatenbank.Verbunden(db);
                 // Clicks OK in the message box that the batch shows for each ISBN.
                 int intMeldungen = 0;
                 Timer objTimer = new Timer();
@@ -103,9 +89,9 @@ namespace BelleTro.Tests
                 objTimer.Start();
                 objCDBib.search_isbn_stapel();
                 objTimer.Stop();
-                Assert.Equal(2, Anzahl(db, "SELECT COUNT(*) FROM Artikel"));
+                Assert.Equal(2, TestDatenbank.Anzahl(db, "SELECT COUNT(*) FROM Artikel"));
                 // Each of the two ISBNs imported once from each of the two CD sources.
-                Assert.Equal(4, Anzahl(db, "SELECT COUNT(*) FROM TMP_Artikel_LetztImportierte_verarbeiten"));
+                Assert.Equal(4, TestDatenbank.Anzahl(db, "SELECT COUNT(*) FROM TMP_Artikel_LetztImportierte_verarbeiten"));
                 Assert.Equal(2, intMeldungen);
             });
         }

@@ -8,20 +8,6 @@ namespace BelleTro.Tests
     [Collection("Datenbank")]
     public class SucheTests
     {
-        static clsCDBib Verbunden(string Datenbank)
-        {
-            modProgGlobals.ReleaseGlobals();
-            clsCDBib objCDBib = new clsCDBib();
-            objCDBib.ProgID = "P1";
-            objCDBib.SetConnectString(TestDatenbank.ConnectString(Datenbank));
-            return objCDBib;
-        }
-
-        static int Anzahl(string Datenbank, string Sql)
-        {
-            return Convert.ToInt32(TestDatenbank.Wert(Datenbank, Sql));
-        }
-
         // Two wholesaler sources, given out of SortID order.
         static void ZweiKNVQuellen(string Datenbank)
         {
@@ -35,13 +21,13 @@ namespace BelleTro.Tests
             {
                 string db = TestDatenbank.NeuerName();
                 ZweiKNVQuellen(db);
-                Verbunden(db).KNV_Search_ISBN("3-596-29431-2");
+                TestDatenbank.Verbunden(db).KNV_Search_ISBN("3-596-29431-2");
                 Assert.Equal("9783596294312", TestDatenbank.Wert(db, "SELECT EAN FROM TMP_Artikel_SucheErgebnis WHERE ProgID='P1' AND Artikelident=1"));
                 Assert.Equal("A0000001", TestDatenbank.Wert(db, "SELECT Artikelnummer FROM Artikel WHERE Artikelident=1"));
-                Assert.Equal(600, Anzahl(db, "SELECT LieferantNr FROM [Artikel Einkauf] WHERE LieferantNr IN (600,700) ORDER BY rowid"));
-                Assert.Equal(1, Anzahl(db, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr=700"));
-                Assert.Equal(0, Anzahl(db, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr=800"));
-                Assert.Equal(1, Anzahl(db, "SELECT COUNT(*) FROM Artikel"));
+                Assert.Equal(600, TestDatenbank.Anzahl(db, "SELECT LieferantNr FROM [Artikel Einkauf] WHERE LieferantNr IN (600,700) ORDER BY rowid"));
+                Assert.Equal(1, TestDatenbank.Anzahl(db, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr=700"));
+                Assert.Equal(0, TestDatenbank.Anzahl(db, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr=800"));
+                Assert.Equal(1, TestDatenbank.Anzahl(db, "SELECT COUNT(*) FROM Artikel"));
             });
         }
 
@@ -52,13 +38,13 @@ namespace BelleTro.Tests
             {
                 string db = TestDatenbank.NeuerName();
                 ZweiKNVQuellen(db);
-                clsCDBib objCDBib = Verbunden(db);
+                clsCDBib objCDBib = TestDatenbank.Verbunden(db);
                 Assert.Null(objCDBib.SEARCH_ISBN("9783150000014"));
                 // One hit row from each source, both linked to the imported article.
-                Assert.Equal(2, Anzahl(db, "SELECT COUNT(*) FROM TMP_Artikel_SucheErgebnis WHERE ProgID='P1' AND Artikelident=1"));
-                Assert.Equal(2, Anzahl(db, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr IN (600,700)"));
+                Assert.Equal(2, TestDatenbank.Anzahl(db, "SELECT COUNT(*) FROM TMP_Artikel_SucheErgebnis WHERE ProgID='P1' AND Artikelident=1"));
+                Assert.Equal(2, TestDatenbank.Anzahl(db, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr IN (600,700)"));
                 objCDBib.SEARCH_ISBN("9780000000002");
-                Assert.Equal(2, Anzahl(db, "SELECT COUNT(*) FROM TMP_Artikel_SucheErgebnis"));
+                Assert.Equal(2, TestDatenbank.Anzahl(db, "SELECT COUNT(*) FROM TMP_Artikel_SucheErgebnis"));
             });
         }
 

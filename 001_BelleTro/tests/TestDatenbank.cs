@@ -71,6 +71,24 @@ namespace BelleTro.Tests
             return System.IO.Path.Combine(strDir, "stubs", "vlbapi", "cd");
         }
 
+        /// <summary>
+        /// A clsCDBib of ProgID P1 on the database, with the program's globals cleared as in a new
+        /// process.
+        /// </summary>
+        public static clsCDBib Verbunden(string Datenbank)
+        {
+            modProgGlobals.ReleaseGlobals();
+            clsCDBib objCDBib = new clsCDBib();
+            objCDBib.ProgID = "P1";
+            objCDBib.SetConnectString(ConnectString(Datenbank));
+            return objCDBib;
+        }
+
+        public static int Anzahl(string Datenbank, string Sql)
+        {
+            return Convert.ToInt32(Wert(Datenbank, Sql));
+        }
+
         public static object Wert(string Datenbank, string Sql)
         {
             using (SqlConnection con = new SqlConnection(ConnectString(Datenbank)))

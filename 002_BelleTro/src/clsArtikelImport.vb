@@ -703,16 +703,15 @@ Public MustInherit Class clsBaseQuaveTixArtikelImport
     End Function
 
     ''' <summary>
-    ''' Keeps the article in the in-memory results and also passes it to ArtikelEintragen with the
-    ''' current ProgID and LieferantNr.
+    ''' Keeps the article in the in-memory results, passes it to ArtikelEintragen with the current
+    ''' ProgID and LieferantNr, and records it as a hit of the ProgID in TMP_Artikel_SucheErgebnis.
     ''' </summary>
     Public Sub AddNewArtikel(ByVal Artikel As clsBaseQuaveTixArtikel)
         Dim cmdErgebnis As New SqlCommand
 
         objSearchResults.Add(Artikel)
         ArtikelEintragen(strProgID, True, LieferantNr, Artikel, 0)
-        ' The calling program reads the hits of its ProgID from TMP_Artikel_SucheErgebnis; the
-        ' search links the row to the article by the EAN as Artikel.ISBN holds it.
+        ' The search links the row to the article by the EAN as Artikel.ISBN holds it.
         cmdErgebnis.Connection = objActiveConnection
         cmdErgebnis.CommandText = "INSERT INTO TMP_Artikel_SucheErgebnis(ProgID,EAN,Artikelident) VALUES(@ProgID,@EAN,0)"
         cmdErgebnis.Parameters.AddWithValue("@ProgID", If(strProgID, ""))

@@ -64,7 +64,7 @@ Public Class clsBaseQuaveTixArtikel
     End Property
 
     ''' <summary>
-    ''' Keeps a further price of the article (one per currency) for SonstPreisSpeichern.
+    ''' Keeps a further price of the article for SonstPreisSpeichern, one per call.
     ''' </summary>
     Public Sub AddPreis(ByVal EKNetto As Double, ByVal Rabatt As Double, ByVal VK As Double, ByVal MWST As Byte, ByVal WKZ As String)
         objColPreise.Add(New clsPreisInfo(EKNetto, Rabatt, VK, MWST, WKZ))
