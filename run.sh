@@ -30,6 +30,8 @@ start_stubs() {
 }
 # Only the program's own process reaches the web service, through the stand-in as its proxy.
 web() { http_proxy=http://127.0.0.1:8089 "$@"; }
+# Windows on the display, or under Xvfb when there is none.
+gui() { if [ -n "${DISPLAY:-}" ]; then "$@"; else xvfb-run -a -s "-screen 0 1024x768x24" "$@"; fi; }
 
 case "${1:-}" in
   test)
@@ -39,12 +41,11 @@ case "${1:-}" in
     rm -rf "$data" ;;
   start)
     start_stubs "$top/data"
-    if [ -n "${DISPLAY:-}" ]; then web mono 001_BelleTro/src/bin/Debug/net48/BelleTroCDBib.exe
-    else web xvfb-run -a -s "-screen 0 1024x768x24" mono 001_BelleTro/src/bin/Debug/net48/BelleTroCDBib.exe; fi ;;
+    web gui mono 001_BelleTro/src/bin/Debug/net48/BelleTroCDBib.exe ;;
   example)
     shift
     start_stubs "$top/data"
-    web xvfb-run -a mono 001_BelleTro/example/bin/Debug/net48/Aufrufer.exe "$@" ;;
+    web gui mono 001_BelleTro/example/bin/Debug/net48/Aufrufer.exe "$@" ;;
   *)
     echo "usage: bash run.sh test|start|example METHOD [ARGS]" >&2; exit 2 ;;
 esac
