@@ -22,7 +22,6 @@ static class Program
         SchemaDir = Path.GetFullPath(args[1]);
         SeedDir = Path.GetFullPath(args[2]);
         Directory.CreateDirectory(DataDir);
-        SQLitePCL.Batteries.Init();
         foreach (var addr in new[] { IPAddress.Loopback, IPAddress.IPv6Loopback })
         {
             var tcp = new TcpListener(addr, Port);
@@ -480,15 +479,13 @@ static class Ntlm
         m.Bytes(Encoding.ASCII.GetBytes("NTLMSSP\0")); m.Int(2);
         m.UShort(target.Length); m.UShort(target.Length); m.Int(56);
         m.Int(unchecked((int)0xE2898235));
-        m.Bytes(RandomNumberGenerator());
+        m.Bytes(System.Security.Cryptography.RandomNumberGenerator.GetBytes(8));
         m.Bytes(new byte[8]);
         m.UShort(ti.Length); m.UShort(ti.Length); m.Int(56 + target.Length);
         m.Bytes(new byte[] { 6, 1, 0xB1, 0x1D, 0, 0, 0, 15 });
         m.Bytes(target); m.Bytes(ti);
         return m.ToArray();
     }
-
-    static byte[] RandomNumberGenerator() => System.Security.Cryptography.RandomNumberGenerator.GetBytes(8);
 
     static byte[] Der(byte tag, params byte[][] parts)
     {
