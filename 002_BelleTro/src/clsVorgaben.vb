@@ -22,38 +22,36 @@ Public Class clsVorgaben
             SetCustomProperty = 2 ' Unverändert
         Else
             Try
-                ' The row is fetched again to tell an empty stored value, which gets an update,
-                ' from a missing row, which gets an insert.
-                If WertAlt = "" Then
-                    ' Suchen, ob es das Feld bereits gibt
-                    ' und Update durchführen
-                    ' Parameter für den DataAdapter
-                    objSQL.SelectCommand.Parameters("@Feldname").Value = strKey
-                    ' Den DataAdapter mit dem Argument DataSet aufrufen
-                    objSQL.Fill(dsVorgabe)
+                ' The row is fetched again to tell an existing row, which gets an update,
+                ' from a missing one, which gets an insert.
+                ' Suchen, ob es das Feld bereits gibt
+                ' und Update durchführen
+                ' Parameter für den DataAdapter
+                objSQL.SelectCommand.Parameters("@Feldname").Value = strKey
+                ' Den DataAdapter mit dem Argument DataSet aufrufen
+                objSQL.Fill(dsVorgabe)
 
-                    ' If a key occurs more than once, only the first row is used.
-                    If dsVorgabe.Tables(0).Rows.Count > 0 Then
-                        ' Nur wenn es existiert, braucht man was zu Updaten
-                        dr = dsVorgabe.Tables(0).Rows(0)
-                        If dr("Wert").ToString = Wert Then
-                            SetCustomProperty = 2
-                            Exit Function
-                        End If
-                        ' Parameter für Update
-                        objCmdUpdate.Parameters("@Feldname").Value = strKey
-                        objCmdUpdate.Parameters("@Wert").Value = Wert
-                        ' Zähler
-                        objCmdUpdate.ExecuteNonQuery()
-                        SetCustomProperty = 3
-                    Else
-                        ' Einfügen
-                        ' Parameter für insert
-                        objCmdInsert.Parameters("@Feldname").Value = strKey
-                        objCmdInsert.Parameters("@Wert").Value = Wert
-                        objCmdInsert.ExecuteNonQuery()
-                        SetCustomProperty = 1
+                ' If a key occurs more than once, only the first row is used.
+                If dsVorgabe.Tables(0).Rows.Count > 0 Then
+                    ' Nur wenn es existiert, braucht man was zu Updaten
+                    dr = dsVorgabe.Tables(0).Rows(0)
+                    If dr("Wert").ToString = Wert Then
+                        SetCustomProperty = 2
+                        Exit Function
                     End If
+                    ' Parameter für Update
+                    objCmdUpdate.Parameters("@Feldname").Value = strKey
+                    objCmdUpdate.Parameters("@Wert").Value = Wert
+                    ' Zähler
+                    objCmdUpdate.ExecuteNonQuery()
+                    SetCustomProperty = 3
+                Else
+                    ' Einfügen
+                    ' Parameter für insert
+                    objCmdInsert.Parameters("@Feldname").Value = strKey
+                    objCmdInsert.Parameters("@Wert").Value = Wert
+                    objCmdInsert.ExecuteNonQuery()
+                    SetCustomProperty = 1
                 End If
             Catch
                 ' Any database error gives 0 instead of an exception.

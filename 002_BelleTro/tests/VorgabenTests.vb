@@ -19,6 +19,8 @@ Public Class VorgabenTests
             Dim objVorgaben As New clsVorgaben(con)
             Assert.Equal(1, objVorgaben.SetCustomProperty("Drucker", "Laser"))
             Assert.Equal(2, objVorgaben.SetCustomProperty("Drucker", "Laser"))
+            Assert.Equal(3, objVorgaben.SetCustomProperty("Drucker", "Tinte"))
+            Assert.Equal("Tinte", objVorgaben.GetCustomProperty("Drucker"))
             objVorgaben.GetCustomProperty("Leer", "")
             Assert.Equal(3, objVorgaben.SetCustomProperty("Leer", "voll"))
             Assert.Equal("voll", objVorgaben.GetCustomProperty("Leer"))
