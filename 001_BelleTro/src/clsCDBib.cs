@@ -151,6 +151,7 @@ namespace BelleTro
     modProgGlobals.GlobalVar = new System_GlobaleVariablen(objCon);
    }
    objInfoForm.AddAufrufKNV(1);
+   bool blnKNVGefunden = false;
    try{
     // Clears unlinked hits left for this ProgID by an earlier search. Rows already linked to an
     // article (Artikelident other than 0) are kept, so results build up across calls.
@@ -173,7 +174,9 @@ namespace BelleTro
      objKNV.WebLogin = Conversions.ToString(objRow["Login"]);
      objKNV.WebDB = Conversions.ToString(objRow["CDDB"]);
      objKNV.OpenDatabase();
-     objKNV.SearchISBN(ISBN);
+     if(objKNV.SearchISBN(ISBN)){
+      blnKNVGefunden = true;
+     }
      objKNV.CloseDatabase();
     }
    }
@@ -187,16 +190,15 @@ namespace BelleTro
    objCommand.CommandText = "UPDATE TMP_Artikel_SucheErgebnis SET TMP_Artikel_SucheErgebnis.Artikelident=Artikel.artikelident FROM TMP_Artikel_SucheErgebnis INNER JOIN Artikel ON TMP_Artikel_SucheErgebnis.EAN = Artikel.ISBN WHERE TMP_Artikel_SucheErgebnis.Artikelident=0 AND TMP_Artikel_SucheErgebnis.ProgID='" + SqlProgID() + "'";
    objCommand.Connection = objCon;
    objCommand.ExecuteNonQuery();
-   DataSet objGetDataSet = modArtikel.OpenRecordset("SELECT Artikelident FROM TMP_Artikel_SucheErgebnis WHERE ProgID='" + SqlProgID() + "'" , objCon);
+   DataSet objGetDataSet;
 
-   // The second pass over the VLB sources runs only when this ProgID has no result rows at all,
-   // counting linked rows kept from before. A single leftover linked row therefore stops the VLB
-   // search.
-   if(objGetDataSet.Tables[0].Rows.Count == 0){
+   // The second pass over the VLB sources runs only when no KNV source found the ISBN; linked rows
+   // kept from earlier searches do not count.
+   if(!blnKNVGefunden){
     objInfoForm.AddAufrufVLB(1);
     try{
-     // Only rows with Artikelident 0 are deleted here. Since the count above was zero, this delete
-     // normally finds nothing.
+     // Only rows with Artikelident 0 are deleted here. Since no KNV source found the ISBN, this
+     // delete normally finds nothing.
      objCommand.CommandText = "DELETE FROM TMP_Artikel_SucheErgebnis WHERE TMP_Artikel_SucheErgebnis.ProgID='" + SqlProgID() + "' AND Artikelident=0";
      objCommand.CommandType = CommandType.Text;
      objCommand.Connection = objCon;

@@ -48,6 +48,9 @@ namespace BelleTro.Tests
                 Assert.Equal(1, TestDatenbank.Anzahl(db2, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr=500"));
                 Assert.Equal(0, TestDatenbank.Anzahl(db2, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr IN (600,700)"));
                 Assert.Equal(0, TestDatenbank.Anzahl(db2, "SELECT COUNT(*) FROM SonstPreise"));
+                // The linked row of that hit does not keep the CD from an ISBN the wholesaler lacks.
+                TestDatenbank.Verbunden(db2).SEARCH_ISBN("3257261691");
+                Assert.Equal(1, TestDatenbank.Anzahl(db2, "SELECT COUNT(*) FROM Artikel WHERE Bezeichnung='Das Parfum'"));
             });
         }
 

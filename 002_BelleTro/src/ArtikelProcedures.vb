@@ -59,13 +59,17 @@ Public Class ArtikelProcedures
                 VLB.CloseDatabase()
             Next
         Catch objException As Exception
+            ' A failed search reaches the caller as an error, and nothing is linked.
+            oConnection.Close()
+            Throw
         End Try
 
-        ' This runs after the Try block whether or not the search loop finished. Only rows for
-        ' this ProgID still at Artikelident 0 are linked, by matching EAN to Artikel.ISBN.
+        ' This runs once the search loop has finished. Only rows for this ProgID still at
+        ' Artikelident 0 are linked, by matching EAN to Artikel.ISBN.
         oCmd.CommandText = "UPDATE TMP_Artikel_SucheErgebnis SET TMP_Artikel_SucheErgebnis.Artikelident=Artikel.artikelident FROM TMP_Artikel_SucheErgebnis INNER JOIN Artikel ON TMP_Artikel_SucheErgebnis.EAN = Artikel.ISBN WHERE TMP_Artikel_SucheErgebnis.Artikelident=0 AND TMP_Artikel_SucheErgebnis.ProgID=@ProgID"
         oCmd.Connection = oConnection
         oCmd.ExecuteNonQuery()
+        oConnection.Close()
     End Sub
     <SqlProcedure()> _
     Public Shared Sub SEARCH_ISBN_DIRECT_VLB(ByVal ProgID As String, ByVal ISBN As String)
@@ -108,12 +112,14 @@ Public Class ArtikelProcedures
                 VLB.CloseDatabase()
             Next
         Catch objException As Exception
-
+            oConnection.Close()
+            Throw
         End Try
 
         oCmd.CommandText = "UPDATE TMP_Artikel_SucheErgebnis SET TMP_Artikel_SucheErgebnis.Artikelident=Artikel.artikelident FROM TMP_Artikel_SucheErgebnis INNER JOIN Artikel ON TMP_Artikel_SucheErgebnis.EAN = Artikel.ISBN WHERE TMP_Artikel_SucheErgebnis.Artikelident=0 AND TMP_Artikel_SucheErgebnis.ProgID=@ProgID"
         oCmd.Connection = oConnection
         oCmd.ExecuteNonQuery()
+        oConnection.Close()
     End Sub
 
     Private Shared Function ValidateCertificate(ByVal sender As Object, _

@@ -21,8 +21,9 @@ Module UtilStrings
 
     Public Function FileToString(ByVal strFileName As String) As String
         ' Datei einlesen...
+        Dim FS As System.IO.FileStream = Nothing
         Try
-            Dim FS As New System.IO.FileStream(strFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            FS = New System.IO.FileStream(strFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
             Dim m_SR As New System.IO.StreamReader(FS)
             FileToString = m_SR.ReadToEnd()
             m_SR.Close()
@@ -31,6 +32,9 @@ Module UtilStrings
             ' Any error, such as a missing file, gives an empty string, the same as an empty file.
             FileToString = ""
             Exit Function
+        Finally
+            ' The file is released also when reading it fails.
+            If FS IsNot Nothing Then FS.Close()
         End Try
     End Function
     Public Function StringLeer(ByVal st As String) As Boolean

@@ -633,8 +633,9 @@ Public MustInherit Class clsBaseQuaveTixArtikelImport
     Friend MustOverride Sub GetVerlagsdaten(ByVal objAdr As clsQuaveTixBaseAdresse)
 
     ''' <summary>
-    ''' Opens the directory, stores every hit for the ISBN and closes the directory again. If the
-    ''' directory cannot be opened, a message box is shown and the function returns False.
+    ''' Opens the directory, stores every hit for the ISBN and closes the directory again. Returns
+    ''' True when the ISBN was found. If the directory cannot be opened, a message box is shown and
+    ''' the function returns False.
     ''' </summary>
     Public Function SearchISBN(ByVal ISBN As String) As Boolean
         Dim blnRet As Boolean
@@ -646,6 +647,7 @@ Public MustInherit Class clsBaseQuaveTixArtikelImport
             ' Do...Loop Until runs the body before the first EndISBNSearch check. StartISBNSearch
             ' must therefore return True only when at least one hit exists.
             If StartISBNSearch(ISBN) Then
+                blnRet = True
                 Do
                     ' A fresh article for each hit. Reusing one object would make every stored
                     ' entry the same instance.
@@ -664,7 +666,7 @@ Public MustInherit Class clsBaseQuaveTixArtikelImport
     ''' <summary>
     ''' For each hit, compares the directory's retail price with the VK stored for Artikelident and
     ''' writes the directory's price when they differ. A matching price, or an Artikelident with no
-    ''' row, leaves the table unchanged.
+    ''' row, leaves the table unchanged. Returns True when the directory holds the ISBN.
     ''' </summary>
     Public Overridable Function CheckArtikelVK_ISBN(ByVal Artikelident As Integer, ByVal ISBN As String) As Boolean
         Dim blnRet As Boolean
@@ -675,6 +677,7 @@ Public MustInherit Class clsBaseQuaveTixArtikelImport
 
         If OpenDatabase() Then
             If StartISBNSearch(ISBN) Then
+                blnRet = True
                 Do
                     objCurArtikel = New clsBaseQuaveTixArtikel
                     GefundeneDatenÜbernehmen()
@@ -684,6 +687,7 @@ Public MustInherit Class clsBaseQuaveTixArtikelImport
                         If objCurArtikel.VK <> dr("VK") Then
                             dr = Nothing
                             ds = Nothing
+                            cmdUpd = New SqlCommand
                             cmdUpd.Connection = objActiveConnection
                             cmdUpd.CommandType = CommandType.Text
                             ' The decimal comma of a German number format is replaced so the SQL
@@ -696,6 +700,7 @@ Public MustInherit Class clsBaseQuaveTixArtikelImport
                     End If
                 Loop Until EndISBNSearch(ISBN)
             End If
+            CloseDatabase()
             dr = Nothing
             ds = Nothing
         End If
@@ -967,15 +972,20 @@ Public Class clsVLBAPI
 
             strDiscVersion = New StringBuilder(100)
 
-            ' Only an exception, such as a missing DLL or entry point, makes this return False;
-            ' the native result codes in intRes do not change the outcome.
+            ' An exception, such as a missing DLL or entry point, or a native result code other
+            ' than 0 makes this return False; a session opened before the failure is closed again.
             Try
                 intRes = VLB_OpenSession(strPfad, strUserID, strPwd, lngSession)
                 ' Opens the database inside the session just created; the previous call filled
                 ' lngSession by reference.
-                intRes = VLB_OpenDatabase(lngSession, strDB)
-                intOpenCount += 1
-                blnRet = True
+                If intRes = 0 Then intRes = VLB_OpenDatabase(lngSession, strDB)
+                If intRes = 0 Then
+                    intOpenCount += 1
+                    blnRet = True
+                ElseIf lngSession <> 0 Then
+                    VLB_CloseSession(lngSession)
+                    lngSession = 0
+                End If
             Catch ex As Exception
                 blnRet = False
             End Try
@@ -1018,6 +1028,11 @@ Public Class clsVLBAPI
             strSuchText.Append("IS=" & Replace(ISBN, "-", ""))
             intRes = VLB_OpenSearch(lngSession, strSuchText, lngSearch)
             intRes = VLB_QueryNumDocuments(lngSession, lngSearch, intDocumentsFound)
+            ' Without a document EndISBNSearch is never reached, so the search is closed here.
+            If intDocumentsFound = 0 Then
+                VLB_CloseSearch(lngSession, lngSearch)
+                lngSearch = 0
+            End If
             ' Documents are counted from 0. GefundeneDatenÜbernehmen reads the document at
             ' intCurDocument and then moves on.
             intCurDocument = 0
@@ -1045,7 +1060,11 @@ Public Class clsVLBAPI
         Dim intRes As Integer
 
         intRes = VLB_QueryCell(lngSession, lngSearch, intCurDocument, VLBField, strBuff, 1000)
-        Return strBuff.ToString
+        If intRes = 0 Then
+            Return strBuff.ToString
+        Else
+            Return ""
+        End If
     End Function
 
     ''' <summary>
@@ -1134,8 +1153,9 @@ Public Class clsVLBAPI
                         objCurArtikel.Verlag = GetValue(Field)
                     Case 4720  'LadenpreisCH
                         ' The VAT rate is queried again by its own code, so this price gets a rate
-                        ' even when the MwStSatz field comes after this one in the document.
-                        objCurArtikel.AddPreis(0, 0, GetXth_Number(GetValue(Field), 1), CByte(GetValue(4711)), "SFR")
+                        ' even when the MwStSatz field comes after this one in the document, and
+                        ' rate 0 when the document has none.
+                        objCurArtikel.AddPreis(0, 0, GetXth_Number(GetValue(Field), 1), CByte(Val(GetValue(4711))), "SFR")
                 End Select
             Next
             ' Without this step EndISBNSearch would never return True.

@@ -52,9 +52,9 @@ Public Class clsEAN
             [cInt] = 10 - ((ungerade * 3 + gerade) Mod 10)
             ' A weighted sum already ending in 0 yields 10, which maps to check digit 0.
             If [cInt] = 10 Then [cInt] = 0
-            ' Only a 13-character number can pass. Otherwise the expected digit goes to SollCheck;
-            ' lengths other than 8 or 13 leave both sums at zero, giving "0".
-            If Len(NR) = 13 And [cInt] = Val(Mid(NR, Len(NR), 1)) Then
+            ' Only an 8- or 13-character number can pass. Otherwise the expected digit goes to
+            ' SollCheck; lengths other than 8 or 13 leave both sums at zero, giving "0".
+            If (Len(NR) = 8 Or Len(NR) = 13) And [cInt] = Val(Mid(NR, Len(NR), 1)) Then
                 [cBool] = True
             Else
                 [cBool] = False
@@ -358,9 +358,9 @@ exitEAN_Ok:
 
         Else
             Dim sEAN As String
-            ' The value is taken as a ten-digit ISBN, and its check digit is replaced by the EAN
-            ' one. For example, "0306406152" becomes "9780306406157".
-            sEAN = "978" & Me.Value
+            ' The value is taken as a ten-digit ISBN without hyphens, and its check digit is
+            ' replaced by the EAN one. For example, "0-306-40615-2" becomes "9780306406157".
+            sEAN = "978" & Replace(Me.Value, "-", "")
             If Not Me.EAN_Ok(sEAN, sollPrüfziffer) Then
                 sEAN = Left(sEAN, 12) & sollPrüfziffer
             End If
@@ -373,7 +373,7 @@ exitEAN_Ok:
         Dim sollPrüfziffer As String
         sollPrüfziffer = ""
 
-        If Me.EAN_Ok(Me.Value, "") = True Then
+        If Me.IsEANmitISBN() Then
             Dim sISBN As String
             ' The EAN check digit is replaced by the modulo-11 one, so "9780306406157" becomes
             ' "0306406152".

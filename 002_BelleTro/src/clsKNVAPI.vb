@@ -90,6 +90,10 @@ Public Function KNV_Titel_Suchen_Start(ByVal SatzVon As Integer, ByVal SatzBis A
         SuchIN.OhneDuplikate = True      'gleiche Doppelte Werte unterdrücken
         SuchIN.SatzVon = SatzVon
         SuchIN.SatzBis = SatzBis
+        SuchIN.Sortierfeld = Sortierfeld
+        SuchIN.SortierfeldSpecified = True
+        SuchIN.Sortierrichtung = Sortierrichtung
+        SuchIN.SortierrichtungSpecified = True
         SuchIN.NeueWarengruppen = "YES"
 
         ParamSuchIN.parameter = SuchIN
@@ -315,9 +319,10 @@ Public Overrides Function StartISBNSearch(ISBN As String) As Boolean
     End Function
 
 Public Overrides Function EndISBNSearch(ISBN As String) As Boolean
-        ' While hits remain beyond the current record, this returns False and moves SatzNr on by
-        ' one. For example, with 3 hits it returns False twice (SatzNr 1, then 2), then True.
-        If Me.GefundeneTitel.parameter.Ergebnis(0).Treffer.Value > Me.SatzNr + 1 Then
+        ' While records read by the search remain beyond the current one, this returns False and
+        ' moves SatzNr on by one. For example, with 2 records it returns False once (SatzNr 1),
+        ' then True, also when more hits were reported than records read.
+        If Me.GefundeneTitel.parameter.Saetze.Length > Me.SatzNr + 1 Then
             EndISBNSearch = False
             Me.SatzNr = Me.SatzNr + 1
 

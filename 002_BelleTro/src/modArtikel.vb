@@ -2,7 +2,8 @@ Option Strict Off
 Option Explicit On 
 ''' <summary>
 ''' Article lookup by the kind of number entered, and import of title data into Artikel and [Artikel
-''' Einkauf]. Values are put into the SQL text with single quotes doubled.
+''' Einkauf]. Values are put into the SQL text with single quotes doubled; the imported texts that
+''' ArtikelEintragen cuts to their column widths go in as parameters.
 ''' </summary>
 Module modArtikel
 	
@@ -325,8 +326,9 @@ Module modArtikel
                 ISBNNummer = Replace(ISBNNummer, "-", "")
                 If Len(SuchKey) = 16 And (Mid(SuchKey, 15, 1) = "/") Then 'Könemann
                     KeyArt = Bestell_Nummer
+                Else
+                    KeyArt = WhichKey(ISBNNummer)
                 End If
-                KeyArt = WhichKey(ISBNNummer)
             ElseIf Len(SuchKey) = Warengruppe Then
                 ISBNNummer = SuchKey
                 '13 Zeichen: ISBN mit Bindestrichen
@@ -363,6 +365,11 @@ Module modArtikel
             SuchFeld = "Seriennummer"
             ArtikelSQL = "SELECT Artikel.* FROM Artikel_SerienNr INNER JOIN Artikel ON Artikel_SerienNr.Artikelident=Artikel.Artikelident " & _
             "WHERE " & SQLDeaktiveAusschließenMaterialArtikel & " Artikel_SerienNr.ArtikelKey='" & Replace(SuchKey, "'", "''") & "'"
+            ArtikelRS = OpenRecordset(ArtikelSQL, objActiveConnection)
+            EindeutigesKriterium = (ArtikelRS.Tables(0).Rows.Count = 0)
+            If Not EindeutigesKriterium Then
+                ArtikelRow = ArtikelRS.Tables(0).Rows(0)
+            End If
         Else
 
             Select Case KeyArt
@@ -374,6 +381,7 @@ Module modArtikel
                         Case ISSN_Nummer
                             EANNummer = SuchKey
                         Case EAN_mit_ISSN_Nummer
+                            EANNummer = SuchKey
                             SuchKey = objEAN.Make_ISSN_Format()
                         Case ISBN_Nummer
                             EANNummer = objEAN.GetEAN()
@@ -400,17 +408,17 @@ Module modArtikel
                         ' call passes Eigene_Artikel_Nummer as key kind, so it cannot land in this
                         ' branch again. On success, ResultIdent has already been set by that call.
                         OK = ArtikelSucheSQL(ProgID, SuchKey, ResultIdent, ISBNEindeutig, Eigene_Artikel_Nummer, False, False, False, False, False, False, False, False, DeaktiveAusschließen)
-                        If OK = False Then
-                            SuchFeld = "Matchcode"
-                            If EAN_Mit_Preis = True Then
-                                ArtikelSQL = "SELECT * FROM Artikel WHERE " & SQLDeaktiveAusschließenMaterialArtikel & " Matchcode Like '0" & Replace(SuchKey, "'", "''") & "%' OR ISBN='" & Replace(SuchKey, "'", "''") & "' OR ISBN='0" & Replace(SuchKey, "'", "''") & "'"
-                            Else
-                                ArtikelSQL = "SELECT * FROM Artikel WHERE " & SQLDeaktiveAusschließenMaterialArtikel & " Matchcode Like '" & Replace(SuchKey, "'", "''") & "%'"
-                            End If
+                    End If
+                    If OK = False Then
+                        SuchFeld = "Matchcode"
+                        If EAN_Mit_Preis = True Then
+                            ArtikelSQL = "SELECT * FROM Artikel WHERE " & SQLDeaktiveAusschließenMaterialArtikel & " Matchcode Like '0" & Replace(SuchKey, "'", "''") & "%' OR ISBN='" & Replace(SuchKey, "'", "''") & "' OR ISBN='0" & Replace(SuchKey, "'", "''") & "'"
                         Else
-                            ArtikelSucheSQL = True
-                            Exit Function
+                            ArtikelSQL = "SELECT * FROM Artikel WHERE " & SQLDeaktiveAusschließenMaterialArtikel & " Matchcode Like '" & Replace(SuchKey, "'", "''") & "%'"
                         End If
+                    Else
+                        ArtikelSucheSQL = True
+                        Exit Function
                     End If
 
                 Case Warengruppe
@@ -452,6 +460,7 @@ Module modArtikel
                             ArtikelSQL = "SELECT * FROM SArtikel_Suche WHERE " & SQLDeaktiveAusschließenBaseArtikel & " EigeneArtikelNummer='" & Replace(SuchKey, "'", "''") & "'"
                             ArtikelRS = OpenRecordset(ArtikelSQL, objActiveConnection)
                             If ArtikelRS.Tables(0).Rows.Count > 0 Then
+                                ArtikelRow = ArtikelRS.Tables(0).Rows(0)
                                 SuchFeld = "EigeneArtikelNummer"
                                 EindeutigesKriterium = False
                             End If
@@ -514,8 +523,8 @@ Module modArtikel
                     If ArtikelRS.Tables(0).Rows.Count = 1 Then
                         ArtikelRow = ArtikelRS.Tables(0).Rows(0)
                         ResultIdent = ArtikelRow("ArtikelIdent")
-                        ArtikelIstBlockiert = ArtikelRow("VK_blockieren")
-                        VKIstBlockiert = ArtikelRow("Artikel_blockieren")
+                        ArtikelIstBlockiert = ArtikelRow("Artikel_blockieren")
+                        VKIstBlockiert = ArtikelRow("VK_blockieren")
                         WarengruppeIstBlockiert = ArtikelRow("Warengruppe_Blockieren")
                         MatchcodeIstBlockiert = ArtikelRow("Matchcode_blockieren")
                         ArtikelSucheSQL = True
@@ -547,8 +556,8 @@ Module modArtikel
                     SelCom.ExecuteNonQuery()
                 End If
             End If
-            ArtikelIstBlockiert = ArtikelRow("VK_blockieren")
-            VKIstBlockiert = ArtikelRow("Artikel_blockieren")
+            ArtikelIstBlockiert = ArtikelRow("Artikel_blockieren")
+            VKIstBlockiert = ArtikelRow("VK_blockieren")
             ArtikelRow = Nothing
         End If
     End Function
@@ -602,7 +611,7 @@ Module modArtikel
             ArtikelIsbnInhalt = False
 
             If Not Artikel.EAN.StringLeer() Then
-                ArtikelSucheSQL(ProgID, Artikel.EAN.Value, iIdent, True, Unbekannt, False, False, False, False, Blockieren, VKBlockieren, WarengruppeBlockieren, Matchcode_Blockieren, True)
+                ArtikelSucheSQL(ProgID, Artikel.EAN.Value, iIdent, True, Unbekannt, False, False, False, Blockieren, VKBlockieren, WarengruppeBlockieren, Matchcode_Blockieren, False, True)
             Else
                 NeuerArtikel = False
                 If Trim(Artikel.TitelNr) <> "" Then
@@ -683,17 +692,21 @@ Module modArtikel
                 End If
 
                 If Not UtilStrings.StringLeer(Artikel.Autor) Or GlobalVar.Artikel_MatchcodeNeuAufbauen() Then
-                    UpdateSQL = UpdateSQL & "Autor='" & Left(Replace(Artikel.Autor, "'", "''"), cLenAutor) & "',"
+                    UpdateSQL = UpdateSQL & "Autor=@Autor,"
+                    SelCom.Parameters.AddWithValue("@Autor", Left(Artikel.Autor, cLenAutor))
                 End If
 
-                UpdateSQL = UpdateSQL & "Verlag='" & Left(Replace(Artikel.Verlag, "'", "''"), cLenVerlag) & "',"
+                UpdateSQL = UpdateSQL & "Verlag=@Verlag,"
+                SelCom.Parameters.AddWithValue("@Verlag", Left(Artikel.Verlag, cLenVerlag))
 
                 If Not UtilStrings.StringLeer(Artikel.BandNr) Then
-                    UpdateSQL = UpdateSQL & "Bandnr='" & Left(Replace(Artikel.BandNr, "'", "''"), cLenBandNr) & "',"
+                    UpdateSQL = UpdateSQL & "Bandnr=@Bandnr,"
+                    SelCom.Parameters.AddWithValue("@Bandnr", Left(Artikel.BandNr, cLenBandNr))
                 End If
 
                 If Not UtilStrings.StringLeer(Artikel.Barsortiment) Then
-                    UpdateSQL = UpdateSQL & "Barsortiment='" & Left(Replace(Artikel.Barsortiment, "'", "''"), cLenBarsortiment) & "',"
+                    UpdateSQL = UpdateSQL & "Barsortiment=@Barsortiment,"
+                    SelCom.Parameters.AddWithValue("@Barsortiment", Left(Artikel.Barsortiment, cLenBarsortiment))
                 End If
 
                 If ArtikelRow("VK") > 0 And Not AktuelleEANNummer Then
@@ -718,15 +731,19 @@ Module modArtikel
                     UpdateSQL = UpdateSQL & "VK=ISNULL(VK,0),"
                 End If
 
-                UpdateSQL = UpdateSQL & "Erschjahr='" & Left(Replace(Artikel.Erscheinung, "'", "''"), cLenErschJahr) & "',"
+                UpdateSQL = UpdateSQL & "Erschjahr=@Erschjahr,"
+                SelCom.Parameters.AddWithValue("@Erschjahr", Left(Artikel.Erscheinung, cLenErschJahr))
 
-                UpdateSQL = UpdateSQL & "Preisinfo='" & Left(Replace(Artikel.PreisInfo, "'", "''"), cLenPreisinfo) & "',"
+                UpdateSQL = UpdateSQL & "Preisinfo=@Preisinfo,"
+                SelCom.Parameters.AddWithValue("@Preisinfo", Left(Artikel.PreisInfo, cLenPreisinfo))
 
                 UpdateSQL = UpdateSQL & "Preisbindung=" & Val(Artikel.Preisbindung) & ","
 
-                UpdateSQL = UpdateSQL & "Auflage='" & Left(Replace(Artikel.Auflage, "'", "''"), cLenAuflage) & "',"
+                UpdateSQL = UpdateSQL & "Auflage=@Auflage,"
+                SelCom.Parameters.AddWithValue("@Auflage", Left(Artikel.Auflage, cLenAuflage))
 
-                UpdateSQL = UpdateSQL & "Einband='" & Left(Replace(Artikel.Einband, "'", "''"), cLenEinband) & "',"
+                UpdateSQL = UpdateSQL & "Einband=@Einband,"
+                SelCom.Parameters.AddWithValue("@Einband", Left(Artikel.Einband, cLenEinband))
                 UpdateSQL = UpdateSQL & "Gewicht=" & Replace(Str(Artikel.Gewicht), ",", ".") & ","
 
                 If PreisNachISBNVonLiB Then
@@ -738,7 +755,8 @@ Module modArtikel
                 UpdateSQL = UpdateSQL & "VerpackEinh=" & Replace(Str(Artikel.VerpackMenge), ",", ".") & ","
 
                 If Artikel.VerpackEinheit <> "" Then
-                    UpdateSQL = UpdateSQL & "EinheitText='" & Left(Replace(Artikel.VerpackEinheit, "'", "''"), cLenEinheitText) & "',"
+                    UpdateSQL = UpdateSQL & "EinheitText=@EinheitText,"
+                    SelCom.Parameters.AddWithValue("@EinheitText", Left(Artikel.VerpackEinheit, cLenEinheitText))
                 End If
 
                 ' Articles created as placeholders (inventory, branch orders, outstanding orders)
@@ -762,27 +780,33 @@ Module modArtikel
                 End If
 
                 If MatchcodeSchreiben Then
-                    UpdateSQL = UpdateSQL & "Matchcode='" & Left(Replace(Artikel.Matchcode, "'", "''"), cLenMatchcode) & "',"
+                    UpdateSQL = UpdateSQL & "Matchcode=@Matchcode,"
+                    SelCom.Parameters.AddWithValue("@Matchcode", Left(Artikel.Matchcode, cLenMatchcode))
                 End If
 
-                UpdateSQL = UpdateSQL & "Reihe='" & Left(Replace(Artikel.Reihe, "'", "''"), cLenReihe) & "',"
+                UpdateSQL = UpdateSQL & "Reihe=@Reihe,"
+                SelCom.Parameters.AddWithValue("@Reihe", Left(Artikel.Reihe, cLenReihe))
 
                 ' Without own product groups, the mapped group always replaces the stored one.
                 ' With own groups, an imported group only fills an empty field.
                 If Not ArtikelRow("Warengruppe_Blockieren") Then
                     If PreisNachISBNVonLiB Or (Not GlobalVar.Eigen_WarenGruppen) Then
                         If Not GlobalVar.Eigen_WarenGruppen Then
-                            UpdateSQL = UpdateSQL & "Warengruppe='" & Left(GetWarengruppeLautSystematik(Artikel.Warengruppe), cLenWarengruppe) & "',"
+                            UpdateSQL = UpdateSQL & "Warengruppe=@Warengruppe,"
+                            SelCom.Parameters.AddWithValue("@Warengruppe", Left(GetWarengruppeLautSystematik(Artikel.Warengruppe), cLenWarengruppe))
                             If Not UtilStrings.StringLeer(Artikel.WarGrIndex) Then
-                                UpdateSQL = UpdateSQL & "WarGrIndex='" & Left(Artikel.WarGrIndex, cLenWarGrIndex) & "',"
+                                UpdateSQL = UpdateSQL & "WarGrIndex=@WarGrIndex,"
+                                SelCom.Parameters.AddWithValue("@WarGrIndex", Left(Artikel.WarGrIndex, cLenWarGrIndex))
                             End If
                         End If
                     Else
                         If UtilStrings.StringLeer(CStr(ArtikelRow("Warengruppe"))) And (Not UtilStrings.StringLeer(Artikel.Warengruppe)) Then
-                            UpdateSQL = UpdateSQL & "Warengruppe='" & Left(GetWarengruppeLautSystematik(Artikel.Warengruppe), cLenWarengruppe) & "',"
+                            UpdateSQL = UpdateSQL & "Warengruppe=@Warengruppe,"
+                            SelCom.Parameters.AddWithValue("@Warengruppe", Left(GetWarengruppeLautSystematik(Artikel.Warengruppe), cLenWarengruppe))
                         End If
                         If UtilStrings.StringLeer(CStr(ArtikelRow("WarGrIndex"))) AndAlso (Not UtilStrings.StringLeer(Artikel.WarGrIndex)) Then
-                            UpdateSQL = UpdateSQL & "WarGrIndex='" & Left(GetWarengruppeLautSystematik(Artikel.WarGrIndex), cLenWarGrIndex) & "',"
+                            UpdateSQL = UpdateSQL & "WarGrIndex=@WarGrIndex,"
+                            SelCom.Parameters.AddWithValue("@WarGrIndex", Left(Artikel.WarGrIndex, cLenWarGrIndex))
                         End If
                     End If
                 End If
@@ -1019,7 +1043,7 @@ Module modArtikel
             UpdateSQL = UpdateSQL & "EK=" & Replace(Str(SetNachkomma(Artikel.EKNetto, 2)), ",", ".") & ","
         End If
 
-        If Not AktuelleISBNNummer And HauptlieferantSetzen Then
+        If AktuelleISBNNummer And HauptlieferantSetzen Then
             UpdateSQL = UpdateSQL & "Hauptlieferant=1,"
         End If
 

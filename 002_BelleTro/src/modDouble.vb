@@ -6,9 +6,7 @@ Public Module modDouble
         p_Ende = 0
         For i = 1 To xNumber
             p_Start = p_Ende + 1
-            ' The last character is never tested as a start, so a one-digit number at the very end
-            ' is not found.
-            While p_Start < Len(St)
+            While p_Start <= Len(St)
                 ' zahl suchen
                 If Mid$(St, p_Start, 1) > "9" Then
                     p_Start = p_Start + 1
@@ -22,9 +20,9 @@ Public Module modDouble
                 End If
 
             End While
-            If p_Start < Len(St) Then
+            If p_Start <= Len(St) Then
                 p_Ende = p_Start
-                While p_Ende < Len(St)
+                While p_Ende <= Len(St)
                     If InStr("1234567890,.", Mid$(St, p_Ende, 1)) > 0 Then
                         p_Ende = p_Ende + 1
                     Else
@@ -40,11 +38,7 @@ Public Module modDouble
         End If
     End Function
 
-    ''' <summary>
-    ''' The parameters are of the VariantType enum, so arguments are held as its Integer values and
-    ''' fractions are lost.
-    ''' </summary>
-    Public Function Maximum(ByVal W1 As VariantType, ByVal W2 As VariantType) As VariantType
+    Public Function Maximum(ByVal W1 As Double, ByVal W2 As Double) As Double
         If (W1 >= W2) Then
             Maximum = W1
         Else
@@ -52,7 +46,7 @@ Public Module modDouble
         End If
     End Function
 
-    Public Function Minimum(ByVal W1 As VariantType, ByVal W2 As VariantType) As VariantType
+    Public Function Minimum(ByVal W1 As Double, ByVal W2 As Double) As Double
         If (W1 <= W2) Then
             Minimum = W1
         Else
@@ -102,7 +96,7 @@ Public Module modDouble
                 ' d.h. 10 Stellen Genauigkeit
                 If (Value < 0) Then
                     a = 0.5
-                    SetNachkomma = CInt(Int((Value * mn) - a) / mn)
+                    SetNachkomma = CInt(Fix((Value * mn) - a) / mn)
                 Else
                     a = 0.5
                     ' Example: N = -1 gives mn = 0.1, so 1235 becomes Int(124.0) / 0.1 = 1240.

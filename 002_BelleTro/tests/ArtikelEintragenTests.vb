@@ -49,6 +49,30 @@ Public Class ArtikelEintragenTests
     End Sub
 
     <Fact>
+    Public Sub ArtikelEintragen_SchreibtHochkommasUndWarengruppen()
+        Using con = NeueDatenbank()
+            Dim objVorgaben As New clsVorgaben(con)
+            objVorgaben.SetCustomProperty("DefaultWarenGruppe", "999")
+            InitProgram(con)
+            Dim objArtikel = NeuerArtikel(10)
+            objArtikel.Autor = New String("a"c, 59) & "'b"
+            objArtikel.WarGrIndex = "1"
+            ArtikelEintragen("P1", False, 4711, objArtikel, 0)
+            Assert.Equal(New String("a"c, 59) & "'", Wert(con, "SELECT Autor FROM Artikel"))
+            Assert.Equal("999", Wert(con, "SELECT Warengruppe FROM Artikel"))
+            Assert.Equal("1", Wert(con, "SELECT WarGrIndex FROM Artikel"))
+            Ausfuehren(con, "UPDATE Vorgaben SET Wert='3' WHERE Feldname='KNO_Libri_Warengruppen'")
+            GlobalVar.Reload()
+            objArtikel = NeuerArtikel(10)
+            objArtikel.Warengruppe = "O'W"
+            objArtikel.WarGrIndex = "'"
+            ArtikelEintragen("P1", False, 4711, objArtikel, 0)
+            Assert.Equal("O'W", Wert(con, "SELECT Warengruppe FROM Artikel"))
+            Assert.Equal("'", Wert(con, "SELECT WarGrIndex FROM Artikel"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LieferantEintragen_BehaeltGespeicherteWerte()
         Using con = NeueDatenbank()
             InitProgram(con)
@@ -57,6 +81,7 @@ Public Class ArtikelEintragenTests
             objArtikel.EKNetto = 7.456
             LieferantEintragen(9, 4711, objArtikel, True)
             Assert.Equal("T1", objArtikel.TitelNr)
+            Assert.True(CBool(Wert(con, "SELECT Hauptlieferant FROM [Artikel Einkauf]")))
             Assert.Equal(7.46, Wert(con, "SELECT EK FROM [Artikel Einkauf]"))
             objArtikel.TitelNr = ""
             objArtikel.EKNetto = 0

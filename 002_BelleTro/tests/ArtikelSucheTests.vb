@@ -26,6 +26,14 @@ Public Class ArtikelSucheTests
             Assert.Equal(2, Suche("9783161484100", DeaktiveAusschliessen:=False))
             Assert.Equal(-1, Suche("Faust", DeaktiveAusschliessen:=False))
             Assert.Equal(1, Suche("Faust"))
+            Ausfuehren(con, "INSERT INTO Artikel(Artikelident,Matchcode,EigeneArtikelNummer) VALUES(4,'O''Brien;Flann','A0000099')")
+            Ausfuehren(con, "INSERT INTO Artikel(Artikelident,ISBN) VALUES(6,'9771234567003')")
+            Ausfuehren(con, "INSERT INTO Artikel_SerienNr(Artikelident,ArtikelKey) VALUES(3,'S1234567')")
+            Assert.Equal(4, Suche("O'Brien"))
+            Assert.Equal(4, Suche("A0000099"))
+            Assert.Equal(6, Suche("9771234567003"))
+            Assert.Equal(3, Suche("S1234567", Serien_Nummer))
+            Assert.Equal(-1, Suche("S7654321", Serien_Nummer))
         End Using
     End Sub
 
@@ -37,13 +45,14 @@ Public Class ArtikelSucheTests
             Dim Ident As Long, Art, VK, WG, MC As Boolean
             Assert.True(ArtikelSucheSQL("P1", "Faust", Ident, True, Unbekannt, False, False, False, Art, VK, WG, MC))
             Assert.Equal(5, Ident)
-            Assert.False(Art)
-            Assert.True(VK)
+            Assert.True(Art)
+            Assert.False(VK)
             Assert.True(WG)
             Assert.True(MC)
-            Ident = 0 : VK = False
+            Ident = 0 : Art = False : VK = True
             Assert.True(ArtikelSucheSQL("P1", "9780306406157", Ident, True, Unbekannt, False, False, False, Art, VK))
-            Assert.True(VK)
+            Assert.True(Art)
+            Assert.False(VK)
         End Using
     End Sub
 

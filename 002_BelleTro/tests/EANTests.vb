@@ -7,6 +7,7 @@ Public Class EANTests
         Assert.False(objEAN.EAN_Ok("9780306406150", Soll))
         Assert.Equal("7", Soll)
         Assert.False(objEAN.EAN_Ok("97803064061A7", ""))
+        Assert.True(objEAN.EAN_Ok("96385074", Soll))
     End Sub
 
     <Fact>
@@ -34,6 +35,7 @@ Public Class EANTests
     <Fact>
     Public Sub GetEAN_Und_GetISBN_WandelnHinUndZurueck()
         Assert.Equal("9780306406157", New clsEAN("0306406152").GetEAN())
+        Assert.Equal("9780306406157", New clsEAN("0-306-40615-2").GetEAN())
         Assert.Equal("9780306406157", New clsEAN("9780306406157").GetEAN())
         Assert.Equal("0306406152", New clsEAN("9780306406157").GetISBN())
         Assert.Equal("0306406152", New clsEAN("0306406152").GetISBN())

@@ -66,14 +66,17 @@ Public Class KNVAPITests
             objKNV.ProgID = "P1"
             objKNV.LieferantNr = 600
             objKNV.Verkehrsnummer = "12345"
-            objKNV.SearchISBN("9780000000002")
+            Assert.False(objKNV.SearchISBN("9780000000002"))
             Assert.Equal(0, CInt(Wert(con, "SELECT COUNT(*) FROM Artikel")))
-            objKNV.SearchISBN("3423130520")
+            Assert.True(objKNV.SearchISBN("3423130520"))
             Assert.Equal("Kafka, Franz: Der Process", Wert(con, "SELECT Autor FROM Artikel"))
             Assert.Equal(9.95, Wert(con, "SELECT VK FROM Artikel"))
             Assert.Equal("3456789", Wert(con, "SELECT TitelNr FROM [Artikel Einkauf] WHERE LieferantNr=80001"))
             Assert.Equal(1, CInt(Wert(con, "SELECT COUNT(*) FROM [Artikel Einkauf] WHERE LieferantNr=600")))
             Assert.Equal("9783423130523", Wert(con, "SELECT EAN FROM TMP_Artikel_SucheErgebnis WHERE ProgID='P1' AND Artikelident=0"))
+            ' Three hits, of which the search reads the first two records.
+            Assert.True(objKNV.SearchISBN("3518100165"))
+            Assert.Equal(2, CInt(Wert(con, "SELECT COUNT(*) FROM TMP_Artikel_SucheErgebnis WHERE EAN='9783518100165'")))
         End Using
     End Sub
 End Class

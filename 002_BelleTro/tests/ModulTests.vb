@@ -45,6 +45,13 @@ Public Class ModulTests
         Assert.Equal(-3.46, SetNachkomma(-3.456, 2))
         Assert.Equal(3.5, SetNachkomma(3.45, 1))
         Assert.Equal(1240.0, SetNachkomma(1235, -1))
+        Assert.Equal(-3.0, SetNachkomma(-3.2, 0))
+    End Sub
+
+    <Fact>
+    Public Sub Maximum_Minimum_BehaltenNachkommastellen()
+        Assert.Equal(2.5, Maximum(2.5, 2.4))
+        Assert.Equal(2.4, Minimum(2.5, 2.4))
     End Sub
 
     <Fact>
@@ -52,6 +59,7 @@ Public Class ModulTests
         Assert.Equal(12.5, GetXth_Number("Preis 12,50 EUR", 1))
         Assert.Equal(7.0, GetXth_Number("3 mal 7 Tage", 2))
         Assert.Equal(0.0, GetXth_Number("kein Preis", 1))
+        Assert.Equal(5.0, GetXth_Number("Preis 5", 1))
     End Sub
 
     <Fact>

@@ -1,8 +1,8 @@
 // Stand-in for the wholesaler's SOAP web service (de.pcbis.ws, version 1.8), not the real service:
 // a small HTTP server on 127.0.0.1 that the program reaches through its http_proxy setting. It
-// answers checkVersion, login, logout, titelSucheLesen (over katalog.json beside this program) and
-// quickOla (orders are appended to <data>/bestellungen.txt). Login is a plain sign-in stand-in: any
-// VKN, user and password get a new session.
+// answers checkVersion, login, logout, titelSucheLesen (over katalog.json beside this program, sorted
+// by Sortierfeld) and quickOla (orders are appended to <data>/bestellungen.txt). Login is a plain
+// sign-in stand-in: any VKN, user and password get a new session.
 // Usage: dotnet KnvStub.dll <port> <data folder>
 using System.Net;
 using System.Net.Sockets;
@@ -136,6 +136,10 @@ static class Program
         var id = Session(p);
         var terms = p.Elements("Suchangabe").Where(x => (string)x.Attribute(Xsi + "nil") != "true").ToList();
         var treffer = Katalog.Where(t => terms.All(term => Passt(t, term))).ToList();
+        // Sortierfeld orders the hits ascending (Sortierrichtung "Vor", the one direction there is).
+        var sortierfeld = (string)p.Element("Sortierfeld");
+        if (!string.IsNullOrEmpty(sortierfeld))
+            treffer = treffer.OrderBy(t => Feld(t, sortierfeld == "ISBN" ? "EAN" : sortierfeld == "Titel" ? "Titel" : "Autor"), StringComparer.OrdinalIgnoreCase).ToList();
         int von = Math.Max(1, (int?)p.Element("SatzVon") ?? 1), bis = Math.Min(treffer.Count, (int?)p.Element("SatzBis") ?? treffer.Count);
         var saetze = treffer.Skip(von - 1).Take(Math.Max(0, bis - von + 1)).Select(t => new XElement("Dokumente",
             new XElement("LangKNOKVXML", new XElement("TITEL", new XElement("BAND",

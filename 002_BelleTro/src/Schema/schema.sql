@@ -28,6 +28,7 @@ CREATE TABLE Artikel (
     EinheitText nvarchar(10) NOT NULL DEFAULT '',
     Matchcode nvarchar(50) NOT NULL DEFAULT '',
     Reihe nvarchar(50) NOT NULL DEFAULT '',
+    Seriennummer nvarchar(50) NOT NULL DEFAULT '',
     Warengruppe nvarchar(6) NOT NULL DEFAULT '',
     WarGrIndex nvarchar(1) NOT NULL DEFAULT '',
     VK money NOT NULL DEFAULT 0,
