@@ -671,7 +671,7 @@ Public MustInherit Class clsBaseQuaveTixArtikelImport
     Public Overridable Function CheckArtikelVK_ISBN(ByVal Artikelident As Integer, ByVal ISBN As String) As Boolean
         Dim blnRet As Boolean
 
-        Dim cmdUpd As New SqlCommand
+        Dim cmdUpd As SqlCommand
         Dim ds As DataSet
         Dim dr As DataRow
 
