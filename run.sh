@@ -19,7 +19,7 @@ pids=()
 trap 'kill "${pids[@]}" 2>/dev/null || true' EXIT
 # $1: the SQL Server stand-in's data folder
 start_stubs() {
-  dotnet stubs/sqlserver/bin/Debug/net10.0/SqlServerStub.dll "$1" 002_BelleTro/src/Schema stubs/sqlserver &
+  dotnet stubs/sqlserver/bin/Debug/net10.0/SqlServerStub.dll "$1" BelleTro/src/Schema stubs/sqlserver &
   pids+=($!)
   dotnet stubs/knv/bin/Debug/net10.0/KnvStub.dll 8089 "$1" &
   pids+=($!)
@@ -41,11 +41,11 @@ case "${1:-}" in
     rm -rf "$data" ;;
   start)
     start_stubs "$top/data"
-    web gui mono 001_BelleTro/src/bin/Debug/net48/BelleTroCDBib.exe ;;
+    web gui mono BelleTroCDBib/src/bin/Debug/net48/BelleTroCDBib.exe ;;
   example)
     shift
     start_stubs "$top/data"
-    web gui mono 001_BelleTro/example/bin/Debug/net48/Aufrufer.exe "$@" ;;
+    web gui mono BelleTroCDBib/example/bin/Debug/net48/Aufrufer.exe "$@" ;;
   *)
     echo "usage: bash run.sh test|start|example METHOD [ARGS]" >&2; exit 2 ;;
 esac
