@@ -81,11 +81,10 @@ namespace BelleTro
    try{
     // The builder has already checked the values, so creating the connection does not open it and
     // does not reach the server here.
-    objCon = new  System.Data.SqlClient.SqlConnection(objSqlVerbindung.ConnectionString);
+    objCon = new SqlConnection(objSqlVerbindung.ConnectionString);
    }
    catch(Exception ex){
-    Exception e = ex;
-    Interaction.MsgBox(e.Message, MsgBoxStyle.OkOnly, null);
+    Interaction.MsgBox(ex.Message, MsgBoxStyle.OkOnly, null);
    }
   }
   #endregion
@@ -93,13 +92,12 @@ namespace BelleTro
   #region "SetConnectString"
   public void SetConnectString(string ConString){
    SqlConnectionStringBuilder objSqlVerbindung = new SqlConnectionStringBuilder(ConString);
-   objCon = new  System.Data.SqlClient.SqlConnection(objSqlVerbindung.ConnectionString);
+   objCon = new SqlConnection(objSqlVerbindung.ConnectionString);
   }
   #endregion
 
   #region "VLB_Check_ArtikelVK"
   public void VLB_Check_ArtikelVK(int Artikelident, string ISBN){
-   SqlCommand objCommand = new SqlCommand();
    // objCon must have been set by SetConnection or SetConnectString first. The Close at the end is
    // skipped if anything outside the try throws, and the next Open on the still-open connection
    // then fails.
@@ -132,15 +130,13 @@ namespace BelleTro
     }
    }
    catch(Exception ex){
-    Exception e = ex;
-    Interaction.MsgBox(e.Message, MsgBoxStyle.OkOnly, null);
+    Interaction.MsgBox(ex.Message, MsgBoxStyle.OkOnly, null);
    }
    objCon.Close();
   }
   #endregion
   #region "SEARCH_ISBN"
   public object SEARCH_ISBN(string ISBN){
-   Collection objRetCollection = new Collection();
    SqlCommand objCommand = new SqlCommand();
    objCon.Open();
    modProgGlobals.objActiveConnection = objCon;
@@ -180,10 +176,9 @@ namespace BelleTro
      objKNV.CloseDatabase();
     }
    }
-   catch(Exception ex){
+   catch(Exception){
     // Errors from any KNV source end the whole loop, so sources with a higher SortID are skipped.
     // Nothing is shown to the caller.
-    Exception e = ex;
    }
    // Links new hits to existing articles by matching EAN to Artikel.ISBN. It runs outside the try,
    // so it still runs when a source lookup above has thrown.
@@ -221,8 +216,7 @@ namespace BelleTro
       objVLB.CloseDatabase();
      }
     }
-    catch(Exception ex){
-     Exception e = ex;
+    catch(Exception){
     }
     objCommand.CommandText = "UPDATE TMP_Artikel_SucheErgebnis SET TMP_Artikel_SucheErgebnis.Artikelident=Artikel.artikelident FROM TMP_Artikel_SucheErgebnis INNER JOIN Artikel ON TMP_Artikel_SucheErgebnis.EAN = Artikel.ISBN WHERE TMP_Artikel_SucheErgebnis.Artikelident=0 AND TMP_Artikel_SucheErgebnis.ProgID='" + SqlProgID() + "'";
     objCommand.Connection = objCon;
@@ -268,8 +262,7 @@ namespace BelleTro
      objVLB.CloseDatabase();
     }
    }
-   catch(Exception ex){
-    Exception e = ex;
+   catch(Exception){
    }
    objCommand.CommandText = "UPDATE TMP_Artikel_SucheErgebnis SET TMP_Artikel_SucheErgebnis.Artikelident=Artikel.artikelident FROM TMP_Artikel_SucheErgebnis INNER JOIN Artikel ON TMP_Artikel_SucheErgebnis.EAN = Artikel.ISBN WHERE TMP_Artikel_SucheErgebnis.Artikelident=0 AND TMP_Artikel_SucheErgebnis.ProgID='" + SqlProgID() + "'";
    objCommand.Connection = objCon;
@@ -313,8 +306,7 @@ namespace BelleTro
      objKNV.CloseDatabase();
     }
    }
-   catch(Exception ex){
-    Exception e = ex;
+   catch(Exception){
    }
    objCommand.CommandText = "UPDATE TMP_Artikel_SucheErgebnis SET TMP_Artikel_SucheErgebnis.Artikelident=Artikel.artikelident FROM TMP_Artikel_SucheErgebnis INNER JOIN Artikel ON TMP_Artikel_SucheErgebnis.EAN = Artikel.ISBN WHERE TMP_Artikel_SucheErgebnis.Artikelident=0 AND TMP_Artikel_SucheErgebnis.ProgID='" + SqlProgID() + "'";
    objCommand.Connection = objCon;
