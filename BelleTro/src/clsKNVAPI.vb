@@ -6,7 +6,7 @@
 Public Class clsKNVAPI
     Inherits clsBaseQuaveTixArtikelImport
     Dim strLine As String
-    Public kNVwEB As New de.pcbis.ws.KNOKVSWHService()
+    Public KNVWeb As New de.pcbis.ws.KNOKVSWHService()
     Dim objSession As New de.pcbis.ws.loginResponse
     Dim lngSearch As Integer
 
@@ -55,9 +55,7 @@ Public Function KNV_QuickOla(ByVal VKN As String, ByVal Benutzer As String, ByVa
             QuickOlaDaten.Bestellnummer = Bestellnr
             QuickOlaDaten.Menge = Menge
             paramQuickOla.parameter = QuickOlaDaten
-            Dim QuickOla As de.pcbis.ws.quickOlaResponse = kNVwEB.quickOla(paramQuickOla)
-
-            Return QuickOla
+            Return KNVWeb.quickOla(paramQuickOla)
         Else
             Return Nothing
         End If
@@ -97,9 +95,7 @@ Public Function KNV_Titel_Suchen_Start(ByVal SatzVon As Integer, ByVal SatzBis A
         SuchIN.NeueWarengruppen = "YES"
 
         ParamSuchIN.parameter = SuchIN
-        Dim Suchrueck As de.pcbis.ws.titelSucheLesenResponse = kNVwEB.titelSucheLesen(ParamSuchIN)
-
-        Return Suchrueck
+        Return KNVWeb.titelSucheLesen(ParamSuchIN)
     Catch ex As Exception
         MsgBox(ex.ToString)
 
@@ -129,9 +125,7 @@ Public Function KNV_Titel_Suchen(ByVal strISBN As String, Optional ByVal DB As S
         SatzBis = 2
         SortierFeld = de.pcbis.ws.SuchfeldType.ISBN
         SortierRichtung = de.pcbis.ws.RichtungType.Vor
-        Dim Titel As de.pcbis.ws.titelSucheLesenResponse = KNV_Titel_Suchen_Start(SatzVon, SatzBis, SortierRichtung, SortierFeld, SuchTermFeld, DB)
-
-        Return Titel
+        Return KNV_Titel_Suchen_Start(SatzVon, SatzBis, SortierRichtung, SortierFeld, SuchTermFeld, DB)
     Catch ex As Exception
         MsgBox(ex.ToString)
 
@@ -187,8 +181,7 @@ Public Function KNV_Titel_Suchen(ByVal strAutor As String, ByVal strTitel As Str
 
         SortierRichtung = de.pcbis.ws.RichtungType.Vor
 
-        Dim Titel As de.pcbis.ws.titelSucheLesenResponse = KNV_Titel_Suchen_Start(SatzVon, SatzBis, SortierRichtung, SortierFeld, SuchTermFeld, DB)
-        Return Titel
+        Return KNV_Titel_Suchen_Start(SatzVon, SatzBis, SortierRichtung, SortierFeld, SuchTermFeld, DB)
     Catch ex As Exception
         MsgBox(ex.ToString)
 
@@ -200,9 +193,8 @@ End Function
         Dim vkn As New de.pcbis.ws.VKNType()
         Dim parmLogin As de.pcbis.ws.login
         Dim LoginDaten As New de.pcbis.ws.LoginIN()
-        Dim LoginRueck2 As New de.pcbis.ws.loginResponse
         ' A result other than "0" only shows a message; the login goes ahead anyway.
-        Dim Version As String = kNVwEB.checkVersion("1.8")
+        Dim Version As String = KNVWeb.checkVersion("1.8")
 
         If Not Version = "0" Then
             MsgBox("WEB-Service passt nicht zu client")
@@ -221,9 +213,8 @@ End Function
         parmLogin.parameter = LoginDaten
         ' The response is kept as objSession; its SessionID goes with every title search and with
         ' the logout.
-        LoginRueck2 = kNVwEB.login(parmLogin)
         ' Loginrückmeldung übernehmen
-        objSession = LoginRueck2
+        objSession = KNVWeb.login(parmLogin)
         ' Returns True whenever the login call returns; an exception from the service reaches the
         ' caller.
         Return (True)
@@ -234,12 +225,10 @@ End Function
         ' Logout
         Dim ParamLogout As New de.pcbis.ws.logout
         Dim LogoutIN As New de.pcbis.ws.LogoutIN
-        Dim LogoutRueck As New de.pcbis.ws.logoutResponse
         LogoutIN.SessionID = LoginDaten.parameter.SessionID
         ParamLogout.parameter = LogoutIN
-        LogoutRueck = kNVwEB.logout(ParamLogout)
 
-        Return (LogoutRueck)
+        Return KNVWeb.logout(ParamLogout)
     End Function
 
 Public Property Verkehrsnummer() As String
@@ -258,21 +247,21 @@ End Sub
 Friend Overrides Sub GefundeneDatenÜbernehmen()
     ' Reads record SatzNr of the result stored by StartISBNSearch. EAN, author and title number
     ' take the first array element.
-    Dim M As de.pcbis.ws.XMLLangTitel = Me.GefundeneTitel.parameter.Saetze(SatzNr).LangKNOKVXML.TITEL.BAND
+    Dim Band As de.pcbis.ws.XMLLangTitel = Me.GefundeneTitel.parameter.Saetze(SatzNr).LangKNOKVXML.TITEL.BAND
 
-    objCurArtikel.EAN.Value = M.EAN(0).Value
-    objCurArtikel.Autor = M.AutorSachtitel(0).Value
-    objCurArtikel.Einband = M.Einband.Value
-    objCurArtikel.Erscheinung = M.Erschjahr.Value
-    objCurArtikel.Gewicht = M.Gewicht.Value
-    objCurArtikel.KNONr = M.Titelnr(0).Value
-    objCurArtikel.MWST = M.Mwstknz.Value
+    objCurArtikel.EAN.Value = Band.EAN(0).Value
+    objCurArtikel.Autor = Band.AutorSachtitel(0).Value
+    objCurArtikel.Einband = Band.Einband.Value
+    objCurArtikel.Erscheinung = Band.Erschjahr.Value
+    objCurArtikel.Gewicht = Band.Gewicht.Value
+    objCurArtikel.KNONr = Band.Titelnr(0).Value
+    objCurArtikel.MWST = Band.Mwstknz.Value
     ' PreisEurD is divided by 100, so 1995 becomes 19.95.
-    objCurArtikel.VK = M.PreisEurD.Value / 100
-    objCurArtikel.WarGrIndex = M.WG.Value
-    objCurArtikel.Verlag = M.Verlag.Value
+    objCurArtikel.VK = Band.PreisEurD.Value / 100
+    objCurArtikel.WarGrIndex = Band.WG.Value
+    objCurArtikel.Verlag = Band.Verlag.Value
 
-    M = Nothing
+    Band = Nothing
 
 End Sub
 

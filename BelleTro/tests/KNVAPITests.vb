@@ -30,7 +30,7 @@ Public Class KNVAPITests
         Dim objSuche As New de.pcbis.ws.titelSucheLesen
         objSuche.parameter = New de.pcbis.ws.TitelSucheLesenIN
         objSuche.parameter.SessionID = objSitzung.parameter.SessionID
-        Assert.ThrowsAny(Of Web.Services.Protocols.SoapException)(Function() objKNV.kNVwEB.titelSucheLesen(objSuche))
+        Assert.ThrowsAny(Of Web.Services.Protocols.SoapException)(Function() objKNV.KNVWeb.titelSucheLesen(objSuche))
     End Sub
 
     <Fact>
