@@ -10,9 +10,9 @@ Public Class clsEAN
         Dim gerade As Integer
         Dim ungerade As Integer
         Dim Ziffer As String
-        Dim [cInt] As Integer
-        Dim [cBool] As Boolean
-        [cBool] = False
+        Dim Prüfziffer As Integer
+        Dim EANokResult As Boolean
+        EANokResult = False
         NR = Replace(NR, "-", "")
         If Not Trim(NR) = "" Then
             Dim c As Byte
@@ -32,7 +32,7 @@ Public Class clsEAN
                         GoTo exitEAN_Ok
                     End If
                 Next
-                [cInt] = 10 - ((ungerade * 3 + gerade) Mod 10)
+                Prüfziffer = 10 - ((ungerade * 3 + gerade) Mod 10)
             ElseIf Len(NR) = 13 Then
                 For c = 1 To 12
                     Ziffer = Mid(NR, c, 1)
@@ -49,20 +49,20 @@ Public Class clsEAN
             End If
             ' For 13 digits, odd positions count once and even positions three times. Example:
             ' 978030640615 gives 27 + 3*22 = 93, and 10 - 3 = 7.
-            [cInt] = 10 - ((ungerade * 3 + gerade) Mod 10)
+            Prüfziffer = 10 - ((ungerade * 3 + gerade) Mod 10)
             ' A weighted sum already ending in 0 yields 10, which maps to check digit 0.
-            If [cInt] = 10 Then [cInt] = 0
+            If Prüfziffer = 10 Then Prüfziffer = 0
             ' Only an 8- or 13-character number can pass. Otherwise the expected digit goes to
             ' SollCheck; lengths other than 8 or 13 leave both sums at zero, giving "0".
-            If (Len(NR) = 8 Or Len(NR) = 13) And [cInt] = Val(Mid(NR, Len(NR), 1)) Then
-                [cBool] = True
+            If (Len(NR) = 8 Or Len(NR) = 13) And Prüfziffer = Val(Mid(NR, Len(NR), 1)) Then
+                EANokResult = True
             Else
-                [cBool] = False
-                SollCheck = Chr(48 + [cInt])
+                EANokResult = False
+                SollCheck = Chr(48 + Prüfziffer)
             End If
         End If
 exitEAN_Ok:
-        Return [cBool]
+        Return EANokResult
     End Function
 
     Public Overloads Function EAN_Ok(ByRef SollPrüfziffer As String) As Boolean
@@ -143,10 +143,10 @@ exitEAN_Ok:
             ' The last character is compared only when Modulo_11_Algorithm succeeds; otherwise the
             ' result stays False.
             If Modulo_11_Algorithm(NR, 8, 8, vPrüfzeichen) = True Then
-                Dim lngCode16 As String
-                lngCode16 = NR
-                lngCode16 = Replace(lngCode16, "-", "")
-                If (Right(lngCode16, 1)) = vPrüfzeichen Then
+                Dim issn As String
+                issn = NR
+                issn = Replace(issn, "-", "")
+                If (Right(issn, 1)) = vPrüfzeichen Then
                     ISSN_Ok = True
                 Else
                     ISSN_Ok = False
@@ -211,7 +211,7 @@ exitEAN_Ok:
 
         ' The longest publisher prefix that VerlagsNummerEintragen stores has 8 digits.
         Dim VerlagsNummerLänge As Integer = 8
-        Dim certain0, [resume] As Boolean
+        Dim certain0, Fertig As Boolean
         Dim cmd As New SqlCommand
         Dim strCmdText As String
 
@@ -220,13 +220,12 @@ exitEAN_Ok:
         Dim dsVerlagsNummer As DataSet
         Dim dtrVerlagsNummer As DataRow
         Dim dta As SqlDataAdapter
-        Dim objEAN As EZString = New EZString
 
 
         dsVerlagsNummer = New DataSet
         dta = New SqlDataAdapter
 
-        If WhichKey(NR, False) = 2 Then ' Excel Format
+        If WhichKey(NR, False) = EAN_Nummer Then ' Excel Format
             NR = Replace(NR, "-", "")
             Make_ISBN_Format = NR
             Exit Function
@@ -262,7 +261,7 @@ exitEAN_Ok:
 
             eanz.Value = NR
 
-            [resume] = False
+            Fertig = False
 
             cmd.Connection = objActiveConnection
             cmd.CommandType = CommandType.Text
@@ -279,7 +278,7 @@ exitEAN_Ok:
 
             ' The loop ends only through a Return. Each pass looks up the prefix at the current
             ' length and shortens it by one when nothing matches.
-            Do While [resume] = False
+            Do While Fertig = False
 
                 strCmdText = "SELECT * FROM VerlagsNummern WHERE VerlagsNr = @VerlagsNr"
                 cmd.Parameters.Clear()
