@@ -639,8 +639,6 @@ Public MustInherit Class clsBaseQuaveTixArtikelImport
     ''' </summary>
     Public Function SearchISBN(ByVal ISBN As String) As Boolean
         Dim blnRet As Boolean
-        Dim strSQL As New StringBuilder
-
 
         If OpenDatabase() Then
             blnRet = False
@@ -738,7 +736,7 @@ Public MustInherit Class clsBaseQuaveTixArtikelImport
 
     Public Property LieferantNr() As Int32
         Get
-            Return CInt(lngLieferantNr)
+            Return lngLieferantNr
         End Get
         Set(ByVal Value As Int32)
             lngLieferantNr = Value
@@ -747,7 +745,7 @@ Public MustInherit Class clsBaseQuaveTixArtikelImport
 
 End Class
 
-Public Class c
+Public Class clsVLBAdresseImport
     Inherits clsBaseQuaveTixAdresseImport
 
 
@@ -1104,12 +1102,11 @@ Public Class clsVLBAPI
     Friend Overrides Sub GefundeneDatenÜbernehmen()
         Dim intRes As Integer
         Dim i As Integer
-        Dim lngDocNr As Long
         Dim Field As Integer
 
         If intDocumentsFound > 0 And intCurDocument < intDocumentsFound Then
             MyBase.GefundeneDatenÜbernehmen()
-            lngDocNr = VLB_QueryNumFields(lngSession, lngSearch, intCurDocument, intCellsFound)
+            intRes = VLB_QueryNumFields(lngSession, lngSearch, intCurDocument, intCellsFound)
             For i = 0 To intCellsFound - 1
                 intRes = VLB_QueryFieldCode(lngSession, lngSearch, intCurDocument, i, Field)
 
