@@ -8,8 +8,7 @@ Option Explicit On
 Module modArtikel
 	
 	''' <summary>
-	''' Key kinds returned by WhichKey and accepted as AKeyArt. Several of these values are also
-	''' used as lengths and as the modulus in this module.
+	''' Key kinds returned by WhichKey and accepted as AKeyArt.
 	''' </summary>
 	Public Const Unbekannt As Integer = 0
 	Public Const ISBN_Nummer As Integer = 1
@@ -109,8 +108,7 @@ Module modArtikel
         '  14 bei einer Lagerreservierungs Nummer
         '  8 (Matchcode-Suche) wenn keine der oberigen Bedingungen erfüllt wurden.
 
-        Dim Nummer, NummerOhne, TestParamN As String
-        Dim bResult As Boolean
+        Dim Nummer, TestParamN As String
         Dim objEan As New clsEAN
 
         ' Anything not recognised, including an empty NR, is returned as Matchcode_Suche.
@@ -130,20 +128,20 @@ Module modArtikel
                 WhichKey = Artikel_Nummer
             ElseIf Mid(Nummer, 1, 1) = "L" And Len(NR) = 8 And NurInterneArtNrZeichen(TestParamN) Then
                 WhichKey = LagerReservierung_Nummer
-            ElseIf Mid(Nummer, 1, 1) = "R" And Len(Nummer) = EAN_mit_ISSN_Nummer And Val(Mid(Nummer, 2, EAN_mit_ISSN_Nummer)) > 0 Then
+            ElseIf Mid(Nummer, 1, 1) = "R" And Len(Nummer) = 12 And Val(Mid(Nummer, 2, 12)) > 0 Then
                 WhichKey = Reservierung_Nummer
             ElseIf Len(Nummer) = 10 Then
                 If objEan.ISBN_Ok(TestParamN) Then
                     WhichKey = ISBN_Nummer
                 End If
-            ElseIf Len(Nummer) = 8 Or Len(Nummer) = Warengruppe Then 'Prüft auf EAN-Code
-                If Mid(Nummer, 1, 3) = "978" And Len(Nummer) = Warengruppe Then
+            ElseIf Len(Nummer) = 8 Or Len(Nummer) = 13 Then 'Prüft auf EAN-Code
+                If Mid(Nummer, 1, 3) = "978" And Len(Nummer) = 13 Then
                     WhichKey = EAN_mit_ISBN_Nummer
-                ElseIf Mid(Nummer, 1, 3) = "979" And Len(Nummer) = Warengruppe Then
+                ElseIf Mid(Nummer, 1, 3) = "979" And Len(Nummer) = 13 Then
                     WhichKey = EAN_mit_ISBN_Nummer
-                ElseIf Mid(Nummer, 1, 3) = "419" And Len(Nummer) = Warengruppe Then
+                ElseIf Mid(Nummer, 1, 3) = "419" And Len(Nummer) = 13 Then
                     WhichKey = EAN_mit_ISSN_Nummer
-                ElseIf Mid(Nummer, 1, 3) = "977" And Len(Nummer) = Warengruppe Then 'Vereinfachung als Allgemeingültig für EAN-Magazin-Codes
+                ElseIf Mid(Nummer, 1, 3) = "977" And Len(Nummer) = 13 Then 'Vereinfachung als Allgemeingültig für EAN-Magazin-Codes
                     WhichKey = EAN_mit_ISSN_Nummer
                 ElseIf objEan.EAN_Ok(TestParamN) Then
                     WhichKey = EAN_Nummer
@@ -199,16 +197,16 @@ Module modArtikel
 					' (StrLen 10, StartGewicht 10) the first nine digits are weighted 10 to 2.
 					Summe = Summe + (StartGewicht + 1 - Zaehler) * CInt(Val(Mid(StWork, Zaehler, 1)))
 				Next 
-				' ISSN_Nummer (11) serves as the modulus. A sum that is not a multiple of 11
-				' becomes the distance to the next multiple: 130 gives 132 - 130 = 2. A distance
-				' of 10 is written as "X", and a multiple of 11 gives "0".
-				If (Summe Mod ISSN_Nummer) <> 0 Then
-					Summe = (1 + (Summe \ ISSN_Nummer)) * ISSN_Nummer - Summe
+				' A sum that is not a multiple of 11 becomes the distance to the next multiple:
+				' 130 gives 132 - 130 = 2. A distance of 10 is written as "X", and a multiple of
+				' 11 gives "0".
+				If (Summe Mod 11) <> 0 Then
+					Summe = (1 + (Summe \ 11)) * 11 - Summe
 				End If
-				If (Summe Mod ISSN_Nummer) = 10 Then
+				If (Summe Mod 11) = 10 Then
 					CalcPrüfziffer = "X"
 				Else
-					CalcPrüfziffer = Chr(48 + (Summe Mod ISSN_Nummer))
+					CalcPrüfziffer = Chr(48 + (Summe Mod 11))
                 End If
                 Result = True
             End If
@@ -271,18 +269,14 @@ Module modArtikel
         '                           - Artikeldeaktivierung eingeführt
         '                           - Blockieren-Kennzeichen eingeführt
         Dim SelCom As New SqlClient.SqlCommand
-        Dim SArtikelRS As DataSet
-        Dim SArtikelEinkaufRS As DataSet
-        Dim SArtikelReservierungRS As DataSet
         Dim ArtikelRS As DataSet
         Dim ArtikelRow As DataRow
-        Dim ArtikelKaufkarteRS As DataSet
         Dim KeyArt As Integer 'Art der übergebenen Nummer
-        Dim SArtikelSQL, ArtikelSQL As String
+        Dim ArtikelSQL As String
         Dim EANNummer, SuchFeld, UmcodierteNr As String
         Dim EindeutigesKriterium As Boolean
         Dim ISBNNummer, SuchKeyPreis As String
-        Dim ArtNr, ArtNr2 As String
+        Dim ArtNr2 As String
         Dim EAN_Mit_Preis As Boolean
         Dim OK As Boolean
         Dim objEAN As clsEAN
@@ -313,9 +307,9 @@ Module modArtikel
             KeyArt = AKeyArt
         Else
             EAN_Mit_Preis = False
-            ' EAN_mit_ISSN_Nummer (12) serves here as a length. A 12-digit numeric key is later
-            ' also compared with ISBN after a leading "0" is added, i.e. in its 13-digit form.
-            If Len(SuchKey) = EAN_mit_ISSN_Nummer Then
+            ' A 12-digit numeric key is later also compared with ISBN after a leading "0" is
+            ' added, i.e. in its 13-digit form.
+            If Len(SuchKey) = 12 Then
                 If IsNumeric(SuchKey) Then
                     EAN_Mit_Preis = True
                 End If
@@ -329,7 +323,7 @@ Module modArtikel
                 Else
                     KeyArt = WhichKey(ISBNNummer)
                 End If
-            ElseIf Len(SuchKey) = Warengruppe Then
+            ElseIf Len(SuchKey) = 13 Then
                 ISBNNummer = SuchKey
                 '13 Zeichen: ISBN mit Bindestrichen
                 'Bindestriche entfernen
@@ -473,26 +467,25 @@ Module modArtikel
         End If
 
         If SuchFeld = "ISBN" Then
-            ' VB names are not case-sensitive, so ISBNEinDeutig is the ISBNEindeutig parameter
-            ' itself. From here on its value depends on the search field, and only an ISBN search
-            ' keeps the caller's value.
-            ISBNEinDeutig = ISBNEindeutig 'berücksichtigt bei mehreren Artikeln als Suchkriterium angegebene ISBN
+            ' From here on ISBNEindeutig depends on the search field, and only an ISBN search keeps
+            ' the caller's value.
+            ISBNEindeutig = ISBNEindeutig 'berücksichtigt bei mehreren Artikeln als Suchkriterium angegebene ISBN
         ElseIf SuchFeld = "Artikelnummer" Then
-            ISBNEinDeutig = True
+            ISBNEindeutig = True
         ElseIf SuchFeld = "PrimaryKey" Then
-            ISBNEinDeutig = True
+            ISBNEindeutig = True
         ElseIf SuchFeld = "EigeneArtikelNummer" Then
-            ISBNEinDeutig = True
+            ISBNEindeutig = True
         ElseIf SuchFeld = "Seriennummer" Then
-            ISBNEinDeutig = True
+            ISBNEindeutig = True
         Else
-            ISBNEinDeutig = False
+            ISBNEindeutig = False
         End If
 
         ' Reached when nothing was found, or when the field (Matchcode, Warengruppe) can match
         ' many articles. A result comes back only if the prefix search below yields exactly one
         ' row; otherwise the function returns False with ResultIdent 0.
-        If EindeutigesKriterium Or Not ISBNEinDeutig Then 'Dh. gefundener Artikel bekannt, zB von Textsuche
+        If EindeutigesKriterium Or Not ISBNEindeutig Then 'Dh. gefundener Artikel bekannt, zB von Textsuche
 
             If SuchFeld = "ISBN" Then
                 ' ResultIdent is a Long, so comparing it with Nothing tests for 0. A caller that
@@ -571,9 +564,7 @@ Module modArtikel
         Dim Blockieren, VKBlockieren, Matchcode_Blockieren, WarengruppeBlockieren As Boolean
         Dim Label As String
         Dim iIdent As Integer
-        Dim NeuerArt, OhneErsatz As Boolean
         Dim MatchcodeSchreiben As Boolean
-        Dim NeueNR As String
         Dim SelCom As New SqlClient.SqlCommand
         Dim ArtikelRS As DataSet
         Dim EinkaufRS As DataSet
@@ -581,14 +572,9 @@ Module modArtikel
         Dim EinkaufRow As DataRow
         Dim RS_Sql As String
         Dim UpdateSQL As String
-        Dim DSN As String
         Dim AktuellerLieferant As Boolean
-        Dim WarenGruppeDefault As String
         Dim SuchKey As String
-        Dim LandKZ As Integer
-        Dim Fehler As Boolean
         Dim ArtNummer As String
-        Dim Isbn_EAN_Code As String
         Dim PreisNachISBNVonLiB As Boolean
         Dim AktuelleEANNummer As Boolean
         Dim objEAN As clsEAN
@@ -602,7 +588,7 @@ Module modArtikel
             iIdent = 0
             SuchKey = Artikel.EAN.Value
 
-            objEAN = CType(Artikel.EAN, clsEAN)
+            objEAN = Artikel.EAN
             If objEAN.ISBN_Ok("") Then
                 Artikel.EAN.Value = Artikel.EAN.Make_ISBN_Format(Artikel.EAN.GetEAN())
                 SuchKey = Artikel.EAN.Value
@@ -979,9 +965,7 @@ Module modArtikel
     Public Sub LieferantEintragen(ByVal ArtikelIdent As Integer, ByVal LieferantNr As Integer, ByVal Artikel As clsBaseQuaveTixArtikel, Optional ByVal IstHauptlieferant As Boolean = False)
 
         Dim ArtikelEinkaufRS As DataSet
-        Dim ArtikelRS As DataSet
         Dim ArtikelEinkaufRow As DataRow
-        Dim ArtikelRow As DataRow
         Dim AktuelleISBNNummer, Neuersatz As Boolean
         Dim HauptlieferantSetzen As Boolean
         Dim UpdateSQL As String
