@@ -15,8 +15,6 @@ Public Class ArtikelProcedures
         ' These shared fields are overwritten on every call and hold the connection of the most
         ' recent call.
         objActiveConnection = oConnection
-        Dim VB As New clsVorgaben(oConnection)
-
         GlobalVar = New System_GlobaleVariablen(oConnection)
         ' A Nothing ProgID becomes an empty string so @ProgID always carries a value for the final
         ' UPDATE.
@@ -78,8 +76,6 @@ Public Class ArtikelProcedures
         oConnection.ConnectionString = "context connection=true"
         oConnection.Open()
         objActiveConnection = oConnection
-        Dim VB As New clsVorgaben(oConnection)
-
         GlobalVar = New System_GlobaleVariablen(oConnection)
         oCmd.Parameters.AddWithValue("@ProgID", If(ProgID, ""))
         Try

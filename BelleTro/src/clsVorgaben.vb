@@ -11,7 +11,6 @@ Public Class clsVorgaben
     Public Function SetCustomProperty(ByVal strKey As String, ByVal Wert As String) As Integer
         ' Liefert Ergebnis mit 0 - fehlgeschlagen; 1 - inserted; 2 - unverändert; 3 - geändert
         Dim WertAlt As String
-        Dim st As String
 
         WertAlt = GetCustomProperty(strKey)
         Dim dsVorgabe As New DataSet("Vorgaben")

@@ -127,7 +127,6 @@ Public Class clsWährungen
         Dim objCmd As New SqlCommand
         Dim dsWährung As New DataSet
 
-        objCon = New SQLConnection
         objColID = New Collection
         objCol = New Collection
         objColWKZ = New Collection
