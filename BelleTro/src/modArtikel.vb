@@ -578,7 +578,7 @@ Module modArtikel
         Dim PreisNachISBNVonLiB As Boolean
         Dim AktuelleEANNummer As Boolean
         Dim objEAN As clsEAN
-        Dim NeuerArtikel As Boolean
+        Dim TitelNrGefunden As Boolean
         Dim ArtikelIsbnInhalt As Boolean
 
         Try
@@ -599,13 +599,12 @@ Module modArtikel
             If Not Artikel.EAN.StringLeer() Then
                 ArtikelSucheSQL(ProgID, Artikel.EAN.Value, iIdent, True, Unbekannt, False, False, False, Blockieren, VKBlockieren, WarengruppeBlockieren, Matchcode_Blockieren, False, True)
             Else
-                NeuerArtikel = False
+                TitelNrGefunden = False
                 If Trim(Artikel.TitelNr) <> "" Then
                     ' Without an EAN, the supplier's own title number identifies the article.
-                    ' NeuerArtikel is True when such a row was found.
                     EinkaufRS = OpenRecordset("SELECT Artikel.* FROM [Artikel Einkauf] INNER JOIN Artikel ON [Artikel Einkauf].Artikelident=Artikel.Artikelident WHERE LieferantNr=" & CStr(LieferantNr) & " AND TitelNr='" & Replace(Artikel.TitelNr, "'", "''") & "'", objActiveConnection)
                     If EinkaufRS.Tables(0).Rows.Count > 0 Then
-                        NeuerArtikel = True
+                        TitelNrGefunden = True
                         EinkaufRow = EinkaufRS.Tables(0).Rows(0)
                         iIdent = EinkaufRow("Artikelident")
                         Blockieren = EinkaufRow("Artikel_blockieren")
@@ -618,7 +617,7 @@ Module modArtikel
                 End If
                 'wenn auch kein TitelNr Nr übergeben, dann über Matchcode und eine Reihe von eindeutigen Kriterien gehen
 
-                If Not NeuerArtikel And Artikel.Matchcode <> "" Then
+                If Not TitelNrGefunden And Artikel.Matchcode <> "" Then
 
 
                     ArtikelRS = OpenRecordset("SELECT * FROM Artikel WHERE Matchcode LIKE '" & Artikel.Matchcode.Replace("'", "''") & "%'", objActiveConnection)
@@ -966,7 +965,7 @@ Module modArtikel
 
         Dim ArtikelEinkaufRS As DataSet
         Dim ArtikelEinkaufRow As DataRow
-        Dim AktuelleISBNNummer, Neuersatz As Boolean
+        Dim OhneHauptlieferant, Neuersatz As Boolean
         Dim HauptlieferantSetzen As Boolean
         Dim UpdateSQL As String
         Dim SelCom As New SqlClient.SqlCommand
@@ -975,12 +974,11 @@ Module modArtikel
             Exit Sub
         End If
 
-        ' AktuelleISBNNummer is True when no row of this article is marked Hauptlieferant yet.
         ArtikelEinkaufRS = OpenRecordset("SELECT * FROM [Artikel Einkauf] WHERE Hauptlieferant<>0 AND Artikelident=" & CStr(ArtikelIdent), objActiveConnection)
         If ArtikelEinkaufRS.Tables(0).Rows.Count <= 0 Then
-            AktuelleISBNNummer = True
+            OhneHauptlieferant = True
         Else
-            AktuelleISBNNummer = False
+            OhneHauptlieferant = False
         End If
 
         ArtikelEinkaufRS = OpenRecordset("SELECT * FROM [Artikel Einkauf] WHERE LieferantNr=" & CStr(LieferantNr) & " AND Artikelident=" & CStr(ArtikelIdent), objActiveConnection)
@@ -1027,7 +1025,7 @@ Module modArtikel
             UpdateSQL = UpdateSQL & "EK=" & Replace(Str(SetNachkomma(Artikel.EKNetto, 2)), ",", ".") & ","
         End If
 
-        If AktuelleISBNNummer And HauptlieferantSetzen Then
+        If OhneHauptlieferant And HauptlieferantSetzen Then
             UpdateSQL = UpdateSQL & "Hauptlieferant=1,"
         End If
 
